@@ -543,4 +543,17 @@ Partial Public Class SongWriter
 
 
     End Function
+
+    Public Function KeyChords(keycode As Integer) As Integer
+        ' Same key tables as KeySolo, read through Key: the index goes to Msg.NoteChords and the
+        ' key of the chords keyboard is shown grey.
+        If Key(keycode) = 0 Then
+            Return 0
+        End If
+
+        Msg.NoteChords = Msg.NoteTest
+        lblChordscKey(Msg.NoteChords).BackColor = Color.Gray
+        Return Msg.NoteChords
+
+    End Function
 End Class

@@ -1,11 +1,6 @@
 Partial Public Class SongWriter
     Inherits Form
 
-    Private Property GoOnSup As Button
-    Private Property GoBackSup As Button
-    Private Property GoOnInf As Button
-    Private Property GoBackInf As Button
-
     Public Sub CreateOctaveButtons()
         Dim GridStartingPosition As Point = New Point(60, 565)
 

@@ -5,6 +5,131 @@ Partial Class SongWriter
     'Exigido pelo Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
+    'NOTA: O procedimento seguinte é exigido pelo Windows Form Designer
+    'Cria os objectos que o código usa e dá os valores que ele lê sem nunca os dar.
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+
+        Me.PautaPictureBox = New PictureBox
+        Me.PautaRichTextBox = New RichTextBox
+        Me.CodeRichTextBox = New RichTextBox
+        Me.MeuMenuStrip = New MenuStrip
+        Me.frmProgressBar = New Form
+        Me.MyProgressBar = New ProgressBar
+        Me.FlLayPanel = New FlowLayoutPanel
+        Me.FlLayPanel2 = New FlowLayoutPanel
+        Me.MemóriaPautaPanel = New FlowLayoutPanel
+        Me.MemóriaPauta = New DataGridView
+        Me.DataShow = New DataGridView
+        Me.LabelInfo2 = New Label
+        Me.SusOrBemois = New Button
+        Me.BemoisOrSus = New Button
+        Me.ButtonSwitch1 = New Button
+        Me.ButtonSwitch2 = New Button
+        Me.LblcomboInfo = New Label
+        Me.LblInstrumInfo = New Label
+        Me.SoloComboBoxInstruments = New ComboBox
+        Me.ChordsComboBoxInstruments = New ComboBox
+        Me.ManualClearBtn = New Button
+        Me.ManualRedrawBtn = New Button
+        Me.ManualReset = New Button
+        Me.InfoNoteLaBel = New Label
+        Me.TextInput = New TextBox
+        Me.GoOnSup = New Button
+        Me.GoBackSup = New Button
+        Me.GoOnInf = New Button
+        Me.GoBackInf = New Button
+
+        Me.ttip = New ToolTip(Me.components)
+        Me.ttip2 = New ToolTip(Me.components)
+        Me.ttip3 = New ToolTip(Me.components)
+        Me.ttip5 = New ToolTip(Me.components)
+        Me.ttip6 = New ToolTip(Me.components)
+        Me.ttip7 = New ToolTip(Me.components)
+        Me.ttip8 = New ToolTip(Me.components)
+        Me.ttip9 = New ToolTip(Me.components)
+        Me.ttip10 = New ToolTip(Me.components)
+        Me.ttip11 = New ToolTip(Me.components)
+        Me.ttip12 = New ToolTip(Me.components)
+        Me.ttip13 = New ToolTip(Me.components)
+        Me.ttip14 = New ToolTip(Me.components)
+        Me.ttip15 = New ToolTip(Me.components)
+        Me.ttip16 = New ToolTip(Me.components)
+        Me.ttip17 = New ToolTip(Me.components)
+
+        ' As teclas dos dois pianos vão de 1 a 61; o índice 0 fica vazio, como nas oitavas e acordes.
+        Me.lblMuscKey = New Label(61) {}
+        Me.lblChordscKey = New Label(61) {}
+        Me.lblOctave = New Label(5) {}
+        Me.lblChords = New Label(11) {}
+        Me.ListKeyPress = New List(Of Integer)
+
+        ' Um teclado de 61 teclas a começar em DO: em cada 12, as brancas são 1 3 5 6 8 10 12 e as
+        ' pretas 2 4 7 9 11. São 36 brancas e 25 pretas.
+        Me.numKeysWhite = Enumerable.Range(1, 61).Where(Function(Tecla) {1, 3, 5, 6, 8, 10, 0}.Contains(Tecla Mod 12)).ToArray()
+        Me.numKeysBlack = Enumerable.Range(1, 61).Where(Function(Tecla) {2, 4, 7, 9, 11}.Contains(Tecla Mod 12)).ToArray()
+
+        ' O nome de cada tecla, oitava a oitava, com o algarismo da oitava depois de um espaço;
+        ' o índice 0 é o cabeçalho da matriz.
+        Dim Sustenidos() As String = {"DO", "#DO", "RE", "#RE", "MI", "FA", "#FA", "SOL", "#SOL", "LA", "#LA", "SI"}
+        Dim Bemóis() As String = {"DO", "bRE", "RE", "bMI", "MI", "FA", "bSOL", "SOL", "bLA", "LA", "bSI", "SI"}
+        Me.OrdemDasNotasComSustenidos = New String(61) {}
+        Me.OrdemDasNotasComBemóis = New String(61) {}
+        OrdemDasNotasComSustenidos(0) = "Sustenidos"
+        OrdemDasNotasComBemóis(0) = "Bemóis"
+        For Tecla As Integer = 1 To 61
+            OrdemDasNotasComSustenidos(Tecla) = Sustenidos((Tecla - 1) Mod 12) & " " & ((Tecla - 1) \ 12 + 1)
+            OrdemDasNotasComBemóis(Tecla) = Bemóis((Tecla - 1) Mod 12) & " " & ((Tecla - 1) \ 12 + 1)
+        Next
+        Me.ColCount = OrdemDasNotasComSustenidos.Length
+
+        ' (0) é nenhum acorde; (1) a (10) seguem os intervalos que lblChordscKey_MouseDown toca.
+        Me.NamedChords = {"Chors =0", "Maior", "Sus4 #5", "Maior b5", "Maior 6", "Sétima",
+                          "Menor", "Menor #5", "Diminuto", "Menor 6", "Menor 7"}
+
+        Me.AlturaDaPauta = 300
+        Me.ComprimentoDaPauta = 8000
+        Me.EspassamentoEntreNotas = 20
+        Me.EspaçoAcidentes = 40 'Fim da zona das claves, que começam em x = 15.
+        Me.VolumeKey = 100
+        Me.Andamento = 2
+
+        Me.MemMáxima = 10
+        Me.MemMaxManual = 10
+        Me.BitmapMemPautaSup = New Bitmap(MemMáxima - 1) {}
+        Me.BitmapMemPautaInf = New Bitmap(MemMáxima - 1) {}
+        Me.BitmapMemPautaManual = New Bitmap(MemMaxManual) {}
+
+        Me.MatNotasDragDrop = New String(0) {}
+        Me.MatSomDragDrop = New Integer(0) {}
+        Me.MatPosDragDrop = New Point(0) {}
+        Me.MatIndexDragDrop = New Integer(0) {}
+
+        ' A paleta: os ícones da pauta e um símbolo de cada tipo que a largada na pauta lê.
+        Me.IconCodeNames = {"_000wSSBem", "_000wSSSus", "_000xSSClaveDeFa", "_000xSSClaveDeSol24x48",
+                            "_001nCSSemiBreve", "_016_CSSemiColcheia", "_016bCSSemiColcheia", "_032_CSFusa",
+                            "_064_CSSemiFusa", "_128nCSQuartiFusa", "_008#CSColcheia", "_004pSSPausa",
+                            "_000cSS04Compasso", "_000lSSLigadura"}
+        Me.IconNames = IconCodeNames
+        Me.IconsCollection = New Microsoft.VisualBasic.Collection
+        Me.ObjList = New List(Of Icon)
+        For Each Nome As String In IconNames
+            ObjList.Add(My.Resources.ResourceManager.GetObject(Nome))
+            IconsCollection.Add(ObjList.Last(), Nome)
+        Next
+        Me.CharNumber = ObjList.Count
+        Me.CharLabel = New Label(CharNumber) {}
+
+        AddHandler Me.Load, AddressOf SongWriter_Load
+        AddHandler Me.KeyDown, AddressOf SongWriter_KeyDown
+        AddHandler Me.KeyUp, AddressOf SongWriter_KeyUp
+        AddHandler Me.FormClosing, AddressOf SongWriter_OnClosing
+        AddHandler PautaPictureBox.DragEnter, AddressOf CharLabel_DragEnter
+        AddHandler PautaPictureBox.DragOver, AddressOf CharLabel_DragOver
+        AddHandler PautaPictureBox.DragDrop, AddressOf CharLabel_DragDrop
+    End Sub
+
     Friend WithEvents FlLayPanel2 As FlowLayoutPanel
 
     Private lblTitle As Label

@@ -13,10 +13,6 @@ Partial Public Class SongWriter
 
     '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 
-    Private Property FlLayPanel As FlowLayoutPanel
-
-    Private Property FlLayPanel2 As FlowLayoutPanel
-
     Dim WithEvents GoBackInf As Button
 
     Dim WithEvents ManualClearBtn As Button
