@@ -211,7 +211,8 @@ ErrorHandler:
 
         Dim Mystery As Integer
 
-        If ModeKeysDown = "Solo" Then
+        ' As in KeyDown, an empty mode is released like Solo.
+        If ModeKeysDown = "Solo" Or ModeKeysDown = "" Then
 
             OffMusicalNote(KeySolo(e.KeyCode), Octave)
 
