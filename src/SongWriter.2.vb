@@ -304,9 +304,10 @@ Erro:               MsgBox("Erro detectado na sub ImplementaçãoDeMenuStrip :  
             MatIndexDragDrop.SetValue(Index, NumItensAdicionados)
         End If
 
-        ' Entries with "p" at character 5 keep name, position and index only. Their MatSomDragDrop
-        ' slot keeps whatever value it already held.
-        If Mid(MyCharName, 5, 1) = "p" Then
+        ' Silent entries ("SS" at characters 6-7: rests, time signatures, ties and accidentals) keep
+        ' name, position and index only. Their MatSomDragDrop slot keeps whatever value it already
+        ' held.
+        If Mid(MyCharName, 6, 2) = "SS" Then
             MatNotasDragDrop.SetValue(MyCharName, NumItensAdicionados)
             MatPosDragDrop.SetValue(Pos, NumItensAdicionados)
             MatIndexDragDrop.SetValue(Index, NumItensAdicionados)

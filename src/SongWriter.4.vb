@@ -122,7 +122,6 @@ Partial Public Class SongWriter
             .ForeColor = Color.DarkBlue
             .TextAlign = ContentAlignment.MiddleCenter
             .BringToFront()
-            AddHandler .MouseClick, AddressOf ManualClearBtn_MouseClick
         End With
         Me.Controls.Add(ManualClearBtn)
 
@@ -137,7 +136,6 @@ Partial Public Class SongWriter
             .ForeColor = Color.DarkGreen
             .TextAlign = ContentAlignment.MiddleCenter
             .BringToFront()
-            AddHandler .MouseClick, AddressOf ManualRedrawBtn_MouseClick
         End With
         Me.Controls.Add(ManualRedrawBtn)
 
@@ -152,7 +150,6 @@ Partial Public Class SongWriter
             .ForeColor = Color.DarkRed
             .TextAlign = ContentAlignment.MiddleCenter
             .BringToFront()
-            AddHandler .MouseClick, AddressOf ManualReset_MouseClick
         End With
         Me.Controls.Add(ManualReset)
 
@@ -436,7 +433,6 @@ L0:
                 TemporizaçãoDaNota(NotaFinalNoDrop, MyCharName)
                 NumItensAdicionados += 1
                 MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, NewCoordNote, NumItensAdicionados, MyIndex)
-                Exit Sub
             Case "SS"
                 PlayMusicalNote(60, VolumeKey, 2)
                 Select Case Mid(MyCharName, 5, 1)
@@ -451,7 +447,7 @@ L0:
                         OpçãoLigação = True
                         NumItensAdicionados += 1
                         MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, NewCoordNote, NumItensAdicionados, MyIndex)
-                    Case "W"
+                    Case "w"
                         ' An accidental dropped at or left of EspaçoAcidentes is kept as permanent
                         ' for the staff. Further right, it applies to a single note.
                         Select Case NewCoordNote.X
