@@ -50,7 +50,12 @@ Public Class ArranqueTests
     Private Shared Function Arranca(ByRef Janela As String) As Process
         Dim Pasta As String = Path.GetDirectoryName(GetType(Global.SongWriter.SongWriter).Assembly.Location)
         Dim Processo As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(Pasta, "SongWriter.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = Pasta})
-        Janela = Programa.X("search --sync --onlyvisible --pid " & Processo.Id & " --name ""Revision 020""").Split(ChrW(10)).Last()
+        ' A procura falha (sem resultado) se uma janela desaparece a meio dela: repete-se.
+        For Tentativa As Integer = 1 To 120
+            Janela = Programa.X("search --onlyvisible --pid " & Processo.Id & " --name ""Revision 020""").Split(ChrW(10)).Last()
+            If Janela <> "" Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
         Threading.Thread.Sleep(1500)
         Return Processo
     End Function
@@ -59,14 +64,18 @@ Public Class ArranqueTests
     Public Sub SairEFecharAJanelaAcabamOPrograma()
         Dim Janela As String = Nothing
         Using Processo As Process = Arranca(Janela)
-            Programa.X($"mousemove --window {Janela} 40 12 click 1")
-            Threading.Thread.Sleep(700)
-            Programa.X($"mousemove --window {Janela} 50 59 click 1")
-            Threading.Thread.Sleep(1000)
-            ' A caixa de confirmação fica no centro do ecrã, com o botão OK no meio.
+            ' Arquivo > Sair, e OK na caixa de confirmação, que fica no centro do ecrã; o clique
+            ' repete-se enquanto o programa, ocupado, não abriu o menu a tempo.
             Dim Ecrã() As String = Programa.X("getdisplaygeometry").Split(" "c)
-            Programa.X($"mousemove {CInt(Ecrã(0)) \ 2} {CInt(Ecrã(1)) \ 2} click 1")
-            Assert.True(Processo.WaitForExit(15000))
+            For Tentativa As Integer = 1 To 5
+                Programa.X($"mousemove --window {Janela} 40 12 click 1")
+                Threading.Thread.Sleep(1000)
+                Programa.X($"mousemove --window {Janela} 50 59 click 1")
+                Threading.Thread.Sleep(1500)
+                Programa.X($"mousemove {CInt(Ecrã(0)) \ 2} {CInt(Ecrã(1)) \ 2} click 1")
+                If Processo.WaitForExit(5000) Then Exit For
+            Next
+            Assert.True(Processo.HasExited)
             Assert.Equal(0, Processo.ExitCode)
         End Using
 
