@@ -171,7 +171,7 @@ Public Class EscreverTests
             P.Muda("MatIndexDragDrop", New Integer() {0, 10, 11, 6})
 
             Dim Som = Programa.Midi(Sub() P.Menu("Play", "Notação Adicionada (Icons)"))
-            Assert.Equal({"on 35 100", "off 35", "on 47 100", "off 47"}, Som.Where(Function(M) Not M.StartsWith("prog")))
+            Assert.Equal({"on 35 100", "off 35", "on 47 100", "off 47"}, Programa.Notas(Som))
             Assert.True(CType(P.Campo("PautaRichTextBox"), RichTextBox).Visible)
             Assert.False(CType(P.Campo("CodeRichTextBox"), RichTextBox).Visible)
         End Using

@@ -121,6 +121,11 @@ Public NotInheritable Class Programa
             Select(Function(M) Nomes(M.Groups(1).Value) & " " & M.Groups(2).Value & If(M.Groups(1).Value = "0x90", " " & M.Groups(3).Value, "")).ToList()
     End Function
 
+    ''' <summary>As mensagens sem as mudanças de instrumento.</summary>
+    Public Shared Function Notas(Mensagens As List(Of String)) As List(Of String)
+        Return Mensagens.Where(Function(M) Not M.StartsWith("prog")).ToList()
+    End Function
+
     ''' <summary>Rato e teclado a sério, no ecrã X, pelo xdotool; devolve o que ele escreve.</summary>
     Public Shared Function X(Argumentos As String) As String
         Using Processo As Process = Process.Start(New ProcessStartInfo("xdotool", Argumentos) With {.UseShellExecute = False, .RedirectStandardOutput = True})

@@ -3,10 +3,6 @@ Public Class TocarTests
 
     Private Shared ReadOnly Rato As MouseEventArgs = Programa.Rato
 
-    Private Shared Function Notas(Mensagens As List(Of String)) As List(Of String)
-        Return Mensagens.Where(Function(M) Not M.StartsWith("prog")).ToList()
-    End Function
-
     <Fact>
     Public Sub OPianoDeCimaTocaComORatoEEscreveANotaDepoisDeEscolherSustenidos()
         Using P As New Programa()
@@ -36,7 +32,7 @@ Public Class TocarTests
                 Programa.Executa(Sub() P.Form.ScrollControlIntoView(Teclas(27)))
                 Dim Primeira As Point = P.Ecrã(Teclas(25), New Point(11, 70))
                 Dim Segunda As Point = P.Ecrã(Teclas(27), New Point(11, 70))
-                Dim Som = Notas(Programa.Midi(Sub()
+                Dim Som = Programa.Notas(Programa.Midi(Sub()
                                                   Programa.X($"mousemove {Primeira.X} {Primeira.Y} mousedown 1")
                                                   Threading.Thread.Sleep(400)
                                                   Programa.X($"mousemove {Segunda.X} {Segunda.Y}")
@@ -88,7 +84,7 @@ Public Class TocarTests
 
             P.Evento(Acordes(2), "OnMouseDown", Rato)
             Dim Antes As Image = Pauta.BackgroundImage
-            Assert.Equal({"on 46 100", "on 50 100", "on 53 100"}, Notas(Programa.Midi(Sub() P.Tecla("OnKeyDown", Keys.A))))
+            Assert.Equal({"on 46 100", "on 50 100", "on 53 100"}, Programa.Notas(Programa.Midi(Sub() P.Tecla("OnKeyDown", Keys.A))))
             Assert.All({25, 29, 32}, Sub(T) Assert.Equal(Color.Gray, Teclas(T).BackColor))
             Assert.NotSame(Antes, Pauta.BackgroundImage)
             Assert.Equal({"off 46", "off 50", "off 53"}, Programa.Midi(Sub() P.Tecla("OnKeyUp", Keys.A)))
@@ -96,7 +92,7 @@ Public Class TocarTests
 
             P.Evento(Acordes(5), "OnMouseDown", Rato)
             Antes = Pauta.BackgroundImage
-            Assert.Equal({"on 46 100", "on 50 100", "on 53 100", "on 55 100"}, Notas(Programa.Midi(Sub() P.Tecla("OnKeyDown", Keys.A))))
+            Assert.Equal({"on 46 100", "on 50 100", "on 53 100", "on 55 100"}, Programa.Notas(Programa.Midi(Sub() P.Tecla("OnKeyDown", Keys.A))))
             Assert.NotSame(Antes, Pauta.BackgroundImage)
             Assert.Equal({"off 46", "off 50", "off 53", "off 55"}, Programa.Midi(Sub() P.Tecla("OnKeyUp", Keys.A)))
 
@@ -117,13 +113,13 @@ Public Class TocarTests
             Dim Acordes = CType(P.Campo("lblChords"), Label())
 
             P.Evento(Acordes(7), "OnMouseDown", Rato)
-            Assert.Equal({"on 46 100", "on 49 100", "on 53 100"}, Notas(Programa.Midi(Sub() P.Evento(Teclas(25), "OnMouseDown", Rato))))
+            Assert.Equal({"on 46 100", "on 49 100", "on 53 100"}, Programa.Notas(Programa.Midi(Sub() P.Evento(Teclas(25), "OnMouseDown", Rato))))
             Assert.All({25, 28, 32}, Sub(T) Assert.Equal(Color.Gray, Teclas(T).BackColor))
             Assert.Equal({"off 46", "off 49", "off 53"}, Programa.Midi(Sub() P.Evento(Teclas(25), "OnMouseUp", Rato)))
             Assert.Equal({Color.White, Color.Black, Color.White}, {25, 28, 32}.Select(Function(T) Teclas(T).BackColor))
 
             P.Evento(Acordes(1), "OnMouseDown", Rato)
-            Assert.Equal({"on 46 100"}, Notas(Programa.Midi(Sub() P.Evento(Teclas(25), "OnMouseDown", Rato))))
+            Assert.Equal({"on 46 100"}, Programa.Notas(Programa.Midi(Sub() P.Evento(Teclas(25), "OnMouseDown", Rato))))
             Assert.Equal({"off 46"}, Programa.Midi(Sub() P.Evento(Teclas(25), "OnMouseUp", Rato)))
             Assert.Equal(Color.White, Teclas(25).BackColor)
         End Using
@@ -137,7 +133,7 @@ Public Class TocarTests
             Assert.Equal(3, CInt(P.Campo("Octave")))
             Assert.Equal(Color.FromArgb(150, 150, 150), Oitavas(3).BackColor)
             Assert.Equal(Color.FromArgb(20, 20, 20), Oitavas(1).BackColor)
-            Assert.Equal({"on 82 100"}, Notas(Programa.Midi(Sub() P.Tecla("OnKeyDown", Keys.A))))
+            Assert.Equal({"on 82 100"}, Programa.Notas(Programa.Midi(Sub() P.Tecla("OnKeyDown", Keys.A))))
             Assert.Equal({"off 82"}, Programa.Midi(Sub() P.Tecla("OnKeyUp", Keys.A)))
         End Using
     End Sub
