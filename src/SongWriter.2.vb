@@ -159,8 +159,6 @@ Erro:               MsgBox("Erro detectado na sub ImplementaçãoDeMenuStrip :  
         ' PlayDragDrop and the array resizing reach.
         ManualClearBtn_MouseClick(sender, e)
         NumItensAdicionados -= 1
-        'Accionando a Func  Apaga nas matrizes MatNotasDragDrop  e MatSomdDragDrop e MatPosDragDrop
-        MatNotasDragDrop.Last().Remove(NumItensAdicionados, 1) 'substituiu-se First() por Last() ...em testes  !
         MatSomDragDrop.Last().Equals(0) ' zero?
         MatPosDragDrop.Last().Equals(0) 'zero?
     End Sub

@@ -122,6 +122,9 @@ Public Class EscreverTests
     Public Sub OMenuEditarDesfazRefazEApagaContandoOsSímbolos()
         Using P As New Programa()
             Dim Pauta = CType(P.Campo("PautaPictureBox"), PictureBox)
+            ' Sem nada largado, UNDO só baixa a contagem.
+            P.Menu("Editar", "UNDO")
+            Assert.Equal(-1, P.Campo("NumItensAdicionados"))
             Dim Imagens = TrêsImagens(P)
 
             P.Menu("Editar", "UNDO")
@@ -133,7 +136,7 @@ Public Class EscreverTests
             P.Menu("Editar", "RESET")
             Assert.Equal(0, P.Campo("NumItensAdicionados"))
             Assert.NotSame(Imagens(2), Pauta.BackgroundImage)
-            Assert.Equal(4, P.Caixas.Count)
+            Assert.Equal(5, P.Caixas.Count)
         End Using
     End Sub
 
