@@ -139,8 +139,8 @@ ERR:    MsgBox("Detectado Erro na Function Designação da Nota  ....." & ErrorT
         Dim Coluna As Integer
         Dim Nota As String
         Dim NumNota As Integer
-        ' The four key indexes are widened to Integer. NotaChordsName is declared without bounds
-        ' and must be sized before this runs.
+        ' The four key indexes are widened to Integer, at 0 to 3. Their names go to
+        ' NotaChordsName at 1 to 4.
         Dim PautaN() As Integer = {PautaNoteChords1, PautaNoteChords2, PautaNoteChords3, PautaNoteChords4} 'Conversão 
         ' Sustenido (#) para Chords (Inferior)
 
@@ -150,13 +150,13 @@ ERR:    MsgBox("Detectado Erro na Function Designação da Nota  ....." & ErrorT
             For Each celula As DataGridViewCell In MemóriaPauta.Rows(2).Cells
                 Coluna = celula.ColumnIndex
                 For NumNota = 1 To 4
-                    If Coluna = PautaN(NumNota) Then
+                    If Coluna = PautaN(NumNota - 1) Then
                         NotaChordsName(NumNota) = MemóriaPauta.Columns(Coluna).Name.ToString
+                        MsgBox("Tocou a nota :  " & NotaChordsName(NumNota))
                     End If
-                    MsgBox("Tocou a nota :  " & NotaChordsName(NumNota))
                 Next
-                Return True
             Next
+            Return True
 
         End If
 
@@ -166,13 +166,13 @@ ERR:    MsgBox("Detectado Erro na Function Designação da Nota  ....." & ErrorT
             For Each celula As DataGridViewCell In MemóriaPauta.Rows(2).Cells
                 Coluna = celula.ColumnIndex
                 For NumNota = 1 To 4
-                    If Coluna = PautaN(NumNota) Then
-                        NotaChordsName(NumNota) = MemóriaPauta.Rows(2).Cells(Coluna).Value.ToString
+                    If Coluna = PautaN(NumNota - 1) Then
+                        NotaChordsName(NumNota) = MemóriaPauta.Rows(3).Cells(Coluna).Value.ToString
+                        MsgBox("Tocou a nota :  " & NotaChordsName(NumNota))
                     End If
-                    MsgBox("Tocou a nota :  " & NotaChordsName(NumNota))
                 Next
-                Return True
             Next
+            Return True
 
         End If
 

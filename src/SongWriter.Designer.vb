@@ -101,6 +101,8 @@ Partial Class SongWriter
         Me.BitmapMemPautaInf = New Bitmap(MemMáxima - 1) {}
         Me.BitmapMemPautaManual = New Bitmap(MemMaxManual) {}
 
+        Me.NotaChordsName = New String(4) {} 'As quatro notas de um acorde, de 1 a 4.
+
         Me.MatNotasDragDrop = New String(0) {}
         Me.MatSomDragDrop = New Integer(0) {}
         Me.MatPosDragDrop = New Point(0) {}

@@ -38,6 +38,20 @@ Public Class RegrasTests
     End Sub
 
     <Fact>
+    Public Sub AsQuatroNotasDeUmAcordeTomamOsNomesDosSustenidosOuDosBemóis()
+        Using P As New Programa()
+            Dim Nomeia = Function(Botão As String) As String()
+                             P.Evento(CType(P.Campo(Botão), Button), "OnMouseClick", Programa.Rato)
+                             Assert.True(CBool(P.Chama("DesignaçãoDaNotaPianoInfChords", CByte(25), CByte(29), CByte(32), CByte(35))))
+                             Return CType(P.Campo("NotaChordsName"), String())
+                         End Function
+            Assert.Equal({Nothing, "DO 3", "MI 3", "SOL 3", "#LA 3"}, Nomeia("SusOrBemois"))
+            Assert.Equal({Nothing, "DO 3", "MI 3", "SOL 3", "bSI 3"}, Nomeia("BemoisOrSus"))
+            Assert.Equal(8, P.Caixas.Where(Function(C) C.StartsWith("Tocou a nota")).Count())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CadaNotaEscritaGuardaAPautaNaMemóriaDaSuaColuna()
         Using P As New Programa()
             Dim Sup = CType(P.Campo("BitmapMemPautaSup"), Bitmap())
