@@ -6,7 +6,8 @@ Partial Public Class SongWriter
 
     '    #######   FUNÇÃO PARA SUBIDA DA PAUTA   ####################
     Public Sub GoOnSuP_MouseDown(Sender As Object, e As MouseEventArgs)
-        ' The index changes before the range check, so the check tests the target position.
+        ' The index changes before the range check, so the check tests the target position. A
+        ' refused step puts it back.
         MemPauta = MemPauta + 1
         ' The highest index accepted is MemMáxima - 2, so with MemMáxima 10 the last image shown
         ' is index 8. Each step moves the coordinates by 20 px, and the check against 7980 stops
@@ -22,6 +23,7 @@ Partial Public Class SongWriter
             PautaPictureBox.BackgroundImage = BitmapMemPautaSup(MemPauta)
         Else
             MsgBox("Atingiu o limite  superior  da  PAUTA")
+            MemPauta = MemPauta - 1
         End If
     End Sub
 
@@ -41,6 +43,7 @@ Partial Public Class SongWriter
             PautaPictureBox.BackgroundImage = BitmapMemPautaSup(MemPauta)
         Else
             MsgBox("Atingiu o limite  minimo  da  PAUTA")
+            MemPauta = MemPauta + 1
         End If
     End Sub
 
@@ -58,6 +61,7 @@ Partial Public Class SongWriter
             PautaPictureBox.BackgroundImage = BitmapMemPautaInf(MemPauta)
         Else
             MsgBox("Atingiu o limite  superior  da  PAUTA")
+            MemPauta = MemPauta - 1
         End If
     End Sub
     Public Sub GoBackInf_MouseDown(Sender As Object, e As MouseEventArgs) Handles GoBackInf.MouseDown
@@ -74,6 +78,7 @@ Partial Public Class SongWriter
             PautaPictureBox.BackgroundImage = BitmapMemPautaInf(MemPauta)
         Else
             MsgBox("Atingiu o limite  minimo  da  PAUTA")
+            MemPauta = MemPauta + 1
         End If
     End Sub
     Private Sub GoOnSuP_MouseHover(Sender As Object, e As EventArgs)

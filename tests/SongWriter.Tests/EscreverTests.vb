@@ -44,10 +44,13 @@ Public Class EscreverTests
             Assert.Same(Inf(2), Pauta.BackgroundImage)
             Assert.Empty(P.Caixas)
 
+            ' Um passo recusado no limite deixa o índice onde estava.
             P.Muda("MemPauta", 8)
             P.Evento(Botão(P, "ttip12", "Retomar Notas Apagadas - Piano Sup"), "OnMouseDown", Rato)
+            Assert.Equal(8, P.Campo("MemPauta"))
             P.Muda("MemPauta", 0)
             P.Evento(Botão(P, "ttip15", "Apagar Notas  - Piano Inf"), "OnMouseDown", Rato)
+            Assert.Equal(0, P.Campo("MemPauta"))
             Assert.Equal({"Atingiu o limite  superior  da  PAUTA", "Atingiu o limite  minimo  da  PAUTA"}, P.Caixas)
         End Using
     End Sub
