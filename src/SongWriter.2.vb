@@ -197,9 +197,11 @@ Erro:               MsgBox("Erro detectado na sub ImplementaçãoDeMenuStrip :  
     Private Sub SubItemMenu7_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         'REDO
         MessageBox.Show("Refaz o que  apagou...")
+        Dim IndiceAntes As Integer = IndiceMemPautaManual
         ManualRedrawBtn_MouseClick(sender, e)
-        ' Raises the count after the redraw, so the next playback includes the restored entry.
-        NumItensAdicionados += 1
+        ' Raises the count after a redraw that stepped, so the next playback includes the
+        ' restored entry.
+        If IndiceMemPautaManual > IndiceAntes Then NumItensAdicionados += 1
 
     End Sub
     Private Sub SubItemMenu8_Click(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -499,9 +499,11 @@ L0:
     Private Sub SubMemPautaManual(ByVal IndiceMemPautaManual As Integer)
         On Error GoTo L0
         ' This subroutine intersepts the draging movement every time one is done.....
-        If IndiceMemPautaManual <= 9 Then
+        If IndiceMemPautaManual <= 10 Then
             BitmapMemPautaManual(IndiceMemPautaManual) = CType(PautaPictureBox.BackgroundImage, Bitmap)
-        ElseIf IndiceMemPautaManual > 9 Then
+            ' A new drop ends what Redo could bring back.
+            If IndiceMemPautaManual < 10 Then BitmapMemPautaManual(IndiceMemPautaManual + 1) = Nothing
+        ElseIf IndiceMemPautaManual > 10 Then
             IndiceMemPautaManual = 0
         End If
         ' We can have maximum of 10 imageas in memory
@@ -527,8 +529,9 @@ L0:
 
     Private Sub ManualRedrawBtn_MouseClick(Sender As Object, e As EventArgs) Handles ManualRedrawBtn.MouseClick
         On Error GoTo L0
-        ' Redo accepts index 9 and moves to slot 10, the last one.
-        If IndiceMemPautaManual <= 9 Then                   ' Ten images of memory
+        ' Redo accepts index 9 and moves to slot 10, the last one. Without a kept image after
+        ' the one shown, nothing happens.
+        If IndiceMemPautaManual <= 9 AndAlso BitmapMemPautaManual(IndiceMemPautaManual + 1) IsNot Nothing Then ' Ten images of memory
             IndiceMemPautaManual += 1
             PautaPictureBox.BackgroundImage = BitmapMemPautaManual(IndiceMemPautaManual)
         ElseIf IndiceMemPautaManual > 9 Then

@@ -86,6 +86,20 @@ Public Class EscreverTests
             Assert.Equal({New Point(195, 129), New Point(295, 129)}, CType(P.Campo("MatPosDragDrop"), Point()).Skip(1).Take(2))
             Assert.Equal(6, P.Campo("IndiceMemPautaManual"))
             Assert.Empty(P.Caixas)
+
+            ' Uma largada depois de Undo acaba com o que Redo traria de volta.
+            Dim Undo = CType(P.Campo("ManualClearBtn"), Button)
+            P.Evento(Undo, "OnMouseClick", Rato)
+            P.Evento(Undo, "OnMouseClick", Rato)
+            P.Arrasta(13, New Point(700, 100))
+            Dim Agora As Image = Pauta.BackgroundImage
+            P.Evento(CType(P.Campo("ManualRedrawBtn"), Button), "OnMouseClick", Rato)
+            Assert.Same(Agora, Pauta.BackgroundImage)
+            Assert.Equal(5, P.Campo("IndiceMemPautaManual"))
+            ' A décima largada guardada fica na última posição da memória.
+            P.Muda("IndiceMemPautaManual", 9)
+            P.Arrasta(13, New Point(750, 100))
+            Assert.Same(Pauta.BackgroundImage, CType(P.Campo("BitmapMemPautaManual"), Bitmap())(10))
         End Using
     End Sub
 
@@ -97,6 +111,11 @@ Public Class EscreverTests
             Dim Undo = CType(P.Campo("ManualClearBtn"), Button)
             Dim Redo = CType(P.Campo("ManualRedrawBtn"), Button)
 
+            ' Sem Undo antes, Redo não tem imagem seguinte e deixa a pauta como está.
+            Dim Antes As Image = Pauta.BackgroundImage
+            P.Evento(Redo, "OnMouseClick", Rato)
+            Assert.Same(Antes, Pauta.BackgroundImage)
+            Assert.Equal(2, P.Campo("IndiceMemPautaManual"))
             P.Evento(Undo, "OnMouseClick", Rato)
             Assert.Same(Imagens(1), Pauta.BackgroundImage)
             P.Evento(Undo, "OnMouseClick", Rato)
@@ -129,6 +148,8 @@ Public Class EscreverTests
             P.Menu("Editar", "UNDO")
             Assert.Equal(-1, P.Campo("NumItensAdicionados"))
             Dim Imagens = TrêsImagens(P)
+            P.Menu("Editar", "REDO")
+            Assert.Equal(2, P.Campo("NumItensAdicionados"))
 
             P.Menu("Editar", "UNDO")
             Assert.Same(Imagens(1), Pauta.BackgroundImage)
@@ -139,7 +160,7 @@ Public Class EscreverTests
             P.Menu("Editar", "RESET")
             Assert.Equal(0, P.Campo("NumItensAdicionados"))
             Assert.NotSame(Imagens(2), Pauta.BackgroundImage)
-            Assert.Equal(5, P.Caixas.Count)
+            Assert.Equal(6, P.Caixas.Count)
         End Using
     End Sub
 
