@@ -407,6 +407,10 @@ L0:
         ' Moves up 16 px to the top edge of the icon, the same 16 px offset DragOver uses.
         NewCoordNote.Y = NewCoordNote.Y - 16
         Dim pt As Point = PautaPictureBox.PointToScreen(New Point(NewCoordNote.X, NewCoordNote.Y))
+        ' The note name is hidden and its place repainted first, so the copy below does not take
+        ' it from the screen.
+        InfoNoteLaBel.Visible = False
+        Application.DoEvents()
 
         With ScreenGr
             ' The icon reaches the stored bitmap by copying screen pixels back, so it has to be
@@ -430,7 +434,6 @@ L0:
         End Try
         ScreenGr.Dispose()
         IsClicked = False
-        InfoNoteLaBel.Visible = False
         '  Memória  Dos Movimentos
 
         Select Case Mid(MyCharName, 6, 2)

@@ -67,6 +67,9 @@ Public Class EscreverTests
             Assert.NotSame(Vazia, Pauta.BackgroundImage)
             Assert.Same(Vazia, CType(P.Campo("BitmapMemPautaManual"), Bitmap())(0))
             Assert.Same(Pauta.BackgroundImage, CType(P.Campo("BitmapMemPautaManual"), Bitmap())(1))
+            ' O nome da nota, mostrado durante o arrasto por cima do símbolo, não fica na imagem.
+            Dim Guardada = CType(Pauta.BackgroundImage, Bitmap)
+            Assert.All(Enumerable.Range(195, 32), Sub(X) Assert.Equal(Color.FromArgb(26, 26, 96).ToArgb(), Guardada.GetPixel(X, 145).ToArgb()))
 
             ' Uma pausa largada a 2 px de uma posição de nota fica nessa posição, e só espera.
             Assert.Equal({"prog 0", "on 105 100"}, Programa.Midi(Sub() P.Arrasta(11, New Point(300, 147))))
