@@ -237,7 +237,7 @@ err:
         End Using
 
         'Controlo de Pauta
-        If CoordenadaXSup > 500 Then FlLayPanel.HorizontalScroll.Value = CoordenadaXSup - 200
+        If CoordenadaXSup > 500 Then FlLayPanel.HorizontalScroll.Value = Math.Min(CoordenadaXSup - 200, FlLayPanel.HorizontalScroll.Maximum)
         ' CoordenadaXInf here is the class field, not a parameter of this method. Setting
         ' HorizontalScroll.Value outside Minimum..Maximum throws, and these lines run outside the
         ' Try.
@@ -318,7 +318,7 @@ err:
         End Using
 
         'Controlo de Pauta
-        If CoordenadaXInf > 500 Then FlLayPanel.HorizontalScroll.Value = CoordenadaXInf - 200
+        If CoordenadaXInf > 500 Then FlLayPanel.HorizontalScroll.Value = Math.Min(CoordenadaXInf - 200, FlLayPanel.HorizontalScroll.Maximum)
         ' Scrolls back when the note lies left of the visible area. Values outside the scroll
         ' range throw here, outside the Try.
         If CoordenadaXInf < FlLayPanel.HorizontalScroll.Value Then FlLayPanel.HorizontalScroll.Value = CoordenadaXInf

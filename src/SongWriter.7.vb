@@ -787,7 +787,7 @@ ErrorHandler:
         ' chord left of the current view scrolls back to it. HorizontalScroll.Value throws if set
         ' outside Minimum..Maximum, and this runs outside the Try.
         If CoordenadaXInf > 500 Then
-            FlLayPanel.HorizontalScroll.Value = CoordenadaXInf - 200
+            FlLayPanel.HorizontalScroll.Value = Math.Min(CoordenadaXInf - 200, FlLayPanel.HorizontalScroll.Maximum)
 
         End If
 

@@ -151,7 +151,7 @@ Partial Public Class SongWriter
         ' Past 500 px, the view keeps the newest column 200 px from the left edge. For x = 700,
         ' the scroll value is 500. HorizontalScroll.Value must stay within Minimum..Maximum or the
         ' setter throws.
-        If CoordenadaXInf > 500 Then FlLayPanel.HorizontalScroll.Value = CoordenadaXInf - 200
+        If CoordenadaXInf > 500 Then FlLayPanel.HorizontalScroll.Value = Math.Min(CoordenadaXInf - 200, FlLayPanel.HorizontalScroll.Maximum)
         If CoordenadaXInf < FlLayPanel.HorizontalScroll.Value Then FlLayPanel.HorizontalScroll.Value = CoordenadaXInf
         ' Once the column reaches Maximum, the user may clear the staff. Answering No keeps
         ' writing past the end.

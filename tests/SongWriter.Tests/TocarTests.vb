@@ -21,6 +21,15 @@ Public Class TocarTests
             Assert.Equal(Color.Black, Teclas(26).BackColor)
             Assert.NotSame(Vazia, Pauta.BackgroundImage)
             Assert.Equal("80X94", CType(P.Campo("LabelInfo2"), Label).Text)
+
+            ' No fim da pauta, quem recusa recomeçar continua a escrever, sem erro.
+            P.Resposta = "Cancel"
+            Dim Fim As Integer = CType(P.Campo("FlLayPanel"), Panel).HorizontalScroll.Maximum
+            For Each X As Integer In {Fim, Fim + 300}
+                P.Muda("CoordenadaXSup", X)
+                P.Clica(Teclas(27))
+            Next
+            Assert.Equal(2, P.Caixas.Where(Function(C) C.StartsWith("Chegou ao Final da Pauta")).Count())
         End Using
     End Sub
 
