@@ -395,7 +395,7 @@ Erro:       MsgBox("Erro detectado na  sub MatrizDasNotasAdicionadasManualmente.
         'Memorizar o estado  vasio da RichtextBox  
         Dim PautaComPorVezesAsNotasAdicionadas As New Bitmap(PautaRichTextBox.Width, PautaRichTextBox.Height)
         ' CreateGraphics draws straight onto the control surface. That drawing is not kept when
-        ' the control repaints.
+        ' the control repaints, so each symbol is also drawn on the bitmap that is pasted.
         Dim GrafPautaComPorVezesAsNotasAdicionadas As Graphics = PautaRichTextBox.CreateGraphics
         Dim BackGroundcolorID As Graphics = Graphics.FromImage(PautaComPorVezesAsNotasAdicionadas)
 
@@ -434,6 +434,7 @@ Erro:       MsgBox("Erro detectado na  sub MatrizDasNotasAdicionadasManualmente.
 
             Dim GrG As Graphics = GrafPautaComPorVezesAsNotasAdicionadas
             GrafPautaComPorVezesAsNotasAdicionadas.DrawImage(MyCharImage, PosDraw)
+            BackGroundcolorID.DrawImage(MyCharImage, PosDraw)
             ' The image reaches the RichTextBox through the system clipboard, so whatever the user
             ' had copied is replaced.
             Clipboard.SetImage(PautaComPorVezesAsNotasAdicionadas)
@@ -484,6 +485,8 @@ Erro:       MsgBox("Erro detectado na  sub MatrizDasNotasAdicionadasManualmente.
             End If
 
         Next I
+        GrafPautaComPorVezesAsNotasAdicionadas.Dispose()
+        BackGroundcolorID.Dispose()
     End Sub
 
     'Partir  da pauta  mostrar a Matriz  EndOf  'Matriz de Consulta  MENUsTRIP
