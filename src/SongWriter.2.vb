@@ -185,8 +185,7 @@ Erro:               MsgBox("Erro detectado na sub ImplementaçãoDeMenuStrip :  
         Me.VerticalScroll.Value = 0
     End Sub
     Private Sub SubItemMenu6_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-        ' Without a buttons argument the box offers only OK.
-        Dim resposta = MessageBox.Show("Deseja mesmo Sair ?...")
+        Dim resposta = MessageBox.Show("Deseja mesmo Sair ?...", "", MessageBoxButtons.OKCancel)
         If resposta = DialogResult.OK Then
             ' End stops the whole process right after the form closes.
             Me.Close()

@@ -64,15 +64,16 @@ Public Class ArranqueTests
     Public Sub SairEFecharAJanelaAcabamOPrograma()
         Dim Janela As String = Nothing
         Using Processo As Process = Arranca(Janela)
-            ' Arquivo > Sair, e OK na caixa de confirmação, que fica no centro do ecrã; o clique
-            ' repete-se enquanto o programa, ocupado, não abriu o menu a tempo.
+            ' Arquivo > Sair, e OK na caixa de confirmação, que fica no centro do ecrã com o OK à
+            ' esquerda do Cancel; o clique repete-se enquanto o programa, ocupado, não abriu o menu
+            ' a tempo.
             Dim Ecrã() As String = Programa.X("getdisplaygeometry").Split(" "c)
             For Tentativa As Integer = 1 To 5
                 Programa.X($"mousemove --window {Janela} 40 12 click 1")
                 Threading.Thread.Sleep(1000)
                 Programa.X($"mousemove --window {Janela} 50 59 click 1")
                 Threading.Thread.Sleep(1500)
-                Programa.X($"mousemove {CInt(Ecrã(0)) \ 2} {CInt(Ecrã(1)) \ 2} click 1")
+                Programa.X($"mousemove {CInt(Ecrã(0)) \ 2 - 45} {CInt(Ecrã(1)) \ 2 + 12} click 1")
                 If Processo.WaitForExit(5000) Then Exit For
             Next
             Assert.True(Processo.HasExited)
