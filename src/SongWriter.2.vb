@@ -517,10 +517,12 @@ Erro:       MsgBox("Erro detectado na  sub MatrizDasNotasAdicionadasManualmente.
 
         With DataShow
 
-            ' Values are copied cell by cell, row index j matching the source row.
+            ' Values are copied cell by cell, row index j matching the source row, into rows
+            ' added once per call.
+            .Rows.Clear()
             For i = 0 To MemóriaPauta.ColumnCount - 1
                 For j = 0 To MemóriaPauta.Rows.Count - 1
-                    .Rows.Add()
+                    If i = 0 Then .Rows.Add()
                     .Rows(j).Cells(i).Value = MemóriaPauta.Rows(j).Cells(i).Value
                 Next j
             Next i

@@ -216,6 +216,8 @@ Partial Public Class SongWriter
         ' DoDragDrop returns only after the drop or a cancel, so the drag handlers run inside this
         ' call.
         CharLabel(MyIndex).DoDragDrop(Bmp, DragDropEffects.Copy Or DragDropEffects.Move)
+        Bmp.Dispose()
+        bmp1.Dispose()
     End Sub
 
     Private Sub CharLabel_MouseCaptureChanged(Sender As Object, e As EventArgs)
@@ -228,9 +230,9 @@ Partial Public Class SongWriter
         On Error GoTo L0
         If Not e.Data.GetDataPresent(GetType(Bitmap)) Then
             e.Effect = DragDropEffects.None
+        Else
+            e.Effect = DragDropEffects.Move
         End If
-
-        e.Effect = DragDropEffects.Move
 
         If e.Effect = DragDropEffects.Move Then
 

@@ -252,6 +252,7 @@ ERR:    MsgBox("Detectado Erro na Function Designação da Nota  ....." & ErrorT
                         G.DrawString(Str(Math.Abs(Val(i - 16))), Fonte, Brushes.Brown, -1, CInt(Y1 - AlturaFonte / 2))
                         LinhasY(i) = Y1
                     End If
+                    Fonte.Dispose()
                 Next
 
                 'Barras de compasso
@@ -375,6 +376,7 @@ ERR:    MsgBox("Detectado Erro na Function Designação da Nota  ....." & ErrorT
                         G.DrawString(Str(Math.Abs(Val(i - 16))), Fonte, Brushes.Brown, -1, CInt(Y1 - AlturaFonte / 2))
                         LinhasY(i) = Y1
                     End If
+                    Fonte.Dispose()
                 Next
 
                 'Barras de compasso
@@ -485,6 +487,7 @@ ERR:    MsgBox("Detectado Erro na Function Designação da Nota  ....." & ErrorT
                         G.DrawString(Str(Math.Abs(Val(i - 16))), Fonte, Brushes.Brown, -1, CInt(Y1 - AlturaFonte / 2))
                         LinhasY(i) = Y1
                     End If
+                    Fonte.Dispose()
                 Next
 
                 'Barras de compasso

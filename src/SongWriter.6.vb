@@ -736,9 +736,8 @@ err:
             .DataSource = arrayDeInstruSolo
             .Size = (New Point(150, 50))
             .Location = (New Point(450, 555 + 10))             'Local do control na janela
-            ' This heading differs from the placeholder used by the key handlers, so the first key
-            ' press replaces it.
-            .Text = "Chords Instrument List"
+            ' The same heading as the placeholder used by the key handlers.
+            .Text = "Solo Instrument List"
             .BackColor = Color.FromArgb(10, 10, 10)
             .ForeColor = Color.FromArgb(120, 120, 120)
             .ItemHeight = 50

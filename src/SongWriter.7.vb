@@ -35,7 +35,7 @@ Partial Public Class SongWriter
 
                     LblInstrumInfo.Text = StrSoloInstrument
 
-                    LblcomboInfo.Text = Instrument2InMemory.ToString
+                    LblcomboInfo.Text = Instrument1InMemory.ToString
 
                     ProcuraOk = True
 
@@ -472,7 +472,7 @@ Partial Public Class SongWriter
 
         End If
 
-        Exit Function
+        Return True
 
 ErrorHandler:
         ' Error-handling routine.
@@ -600,7 +600,7 @@ ErrorHandler:
 
         End If
 
-        Exit Function
+        Return True
 
 ErrorHandler:
         ' Error-handling routine.
