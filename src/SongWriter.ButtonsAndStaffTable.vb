@@ -65,16 +65,12 @@ Partial Public Class SongWriter
 
     Private Sub lblOctave_MouseEnter(sender As Object, e As EventArgs)
 
-        Dim index As Integer = Array.IndexOf(lblOctave, sender) 'the index of the hovered label
-
         ' The hand cursor marks the label as clickable, and MouseLeave restores the default.
         Cursor = Cursors.Hand
 
     End Sub
 
     Private Sub lblOctave_MouseLeave(sender As Object, e As EventArgs)
-
-        Dim index As Integer = Array.IndexOf(lblOctave, sender) 'the index of the left label
 
         Cursor = Cursors.Default
 
@@ -142,15 +138,11 @@ Partial Public Class SongWriter
 
     Private Sub lblChords_MouseEnter(sender As Object, e As EventArgs)
 
-        Dim index As Integer = Array.IndexOf(lblChords, sender) 'the index of the hovered label
-
         Cursor = Cursors.Hand
 
     End Sub
 
     Private Sub lblChords_MouseLeave(sender As Object, e As EventArgs)
-
-        Dim index As Integer = Array.IndexOf(lblChords, sender) 'the index of the left label
 
         Cursor = Cursors.Default
 
@@ -210,7 +202,7 @@ Partial Public Class SongWriter
 
             ' Val returns 0 for a character that is not a digit or is missing, which gives Oitava
             ' = -1.
-            If IsNumeric(CInt(Val(OctaveChar))) Then
+            If IsNumeric(Val(OctaveChar)) Then
                 Dim OctaveNummb As Integer = Val(OctaveChar)
                 Oitava = OctaveNummb - 1
             End If
@@ -291,7 +283,7 @@ Partial Public Class SongWriter
             If Mid(OrdemDasNotasComSustenidos(i), 1, 4) = "#SOL" Then
                 OctaveChar = Mid(OrdemDasNotasComSustenidos(i), 6, 1)
             End If
-            If IsNumeric(CInt(Val(OctaveChar))) Then
+            If IsNumeric(Val(OctaveChar)) Then
                 Dim OctaveNummb As Integer = Val(OctaveChar)
                 Oitava1 = OctaveNummb - 1
             End If
@@ -420,7 +412,7 @@ ERR1:
             If Mid(OrdemDasNotasComBemóis(i), 1, 4) = "bSOL" Then
                 OctaveChar = Mid(OrdemDasNotasComBemóis(i), 6, 1)
             End If
-            If IsNumeric(CInt(Val(OctaveChar))) Then
+            If IsNumeric(Val(OctaveChar)) Then
                 Dim OctaveNummb As Integer = Val(OctaveChar)
                 Oitava = OctaveNummb - 1
             End If
@@ -491,7 +483,7 @@ ERR1:
             If Mid(OrdemDasNotasComBemóis(i), 1, 4) = "bSOL" Then
                 OctaveChar = Mid(OrdemDasNotasComBemóis(i), 6, 1)
             End If
-            If IsNumeric(CInt(Val(OctaveChar))) Then
+            If IsNumeric(Val(OctaveChar)) Then
                 Dim OctaveNummb As Integer = Val(OctaveChar)
                 Oitava1 = OctaveNummb - 1
             End If

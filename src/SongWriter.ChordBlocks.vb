@@ -619,7 +619,6 @@ ErrorHandler:
     Public Sub ColocaçãoEmBlocoDosAcordesTernários(ByVal CoordenadaXInf As Integer, ByVal CoordenadaYSusChords0 As Integer, ByVal AcidSus0 As Boolean, ByVal AcidBem0 As Boolean, ByVal CoordenadaYSusChords1 As Integer, ByVal AcidSus1 As Boolean, ByVal AcidBem1 As Boolean, ByVal CoordenadaYSusChords2 As Integer, ByVal AcidSus2 As Boolean, ByVal AcidBem2 As Boolean)
 
         Dim SemiBreveYsize As Integer = My.Resources._001nCSSemiBreve.Height
-        Dim SemiBreveXsize As Integer = My.Resources._001nCSSemiBreve.Width
 
         Dim SusYsize As Integer = My.Resources._000wSSSus.Height
 
@@ -646,17 +645,11 @@ ErrorHandler:
         Dim rectangleSusDst0 As Rectangle = New Rectangle(NecCoord0, NecSzSus)
         Dim rectangleSzDst0 As Rectangle = New Rectangle(NecCoordSus0, NecSz)
 
-        Dim pointUpperLeft0 As Point = rectangleSusDst0.Location
-
         Dim rectangleSusDst1 As Rectangle = New Rectangle(NecCoord1, NecSzSus)
         Dim rectangleSzDst1 As Rectangle = New Rectangle(NecCoordSus1, NecSz)
 
-        Dim pointUpperLeft1 As Point = rectangleSusDst1.Location
-
         Dim rectangleSusDst2 As Rectangle = New Rectangle(NecCoord2, NecSzSus)
         Dim rectangleSzDst2 As Rectangle = New Rectangle(NecCoordSus2, NecSz)
-
-        Dim pointUpperLeft2 As Point = rectangleSusDst2.Location
 
         Dim MemMáximaMinus2 As Integer = (CoordenadaXInf - 40) / 20
 

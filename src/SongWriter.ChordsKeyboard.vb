@@ -46,7 +46,6 @@ Partial Public Class SongWriter
     ''' </summary>
     Public Sub ColocaçãoEmBlocoDosAcordesQuaternários(ByVal CoordenadaXInf As Integer, ByVal CoordenadaYSusChords0 As Integer, ByVal AcidSus0 As Boolean, ByVal AcidBem0 As Boolean, ByVal CoordenadaYSusChords1 As Integer, ByVal AcidSus1 As Boolean, ByVal AcidBem1 As Boolean, ByVal CoordenadaYSusChords2 As Integer, ByVal AcidSus2 As Boolean, ByVal AcidBem2 As Boolean, ByVal CoordenadaYSusChords3 As Integer, ByVal AcidSus3 As Boolean, ByVal AcidBem3 As Boolean)
         Dim AlturaNota As Integer = My.Resources._001nCSSemiBreve.Height
-        Dim LarguraNota As Integer = My.Resources._001nCSSemiBreve.Width
         Dim AlturaAcidente As Integer = My.Resources._000wSSSus.Height
         ' Y values are note centres. With a 32 px tall icon and Y = 120, the top is 104.
         Dim PontoNota0 As New Point(CoordenadaXInf + EspassamentoEntreNotas, CInt(CoordenadaYSusChords0 - AlturaNota / 2))
@@ -65,23 +64,19 @@ Partial Public Class SongWriter
         Dim TamanhoAcid As New Size(20, 20)
         Dim RectNota0 As New Rectangle(PontoNota0, TamanhoNota)
         Dim RectAcid0 As New Rectangle(PontoAcid0, TamanhoAcid)
-        Dim LocNota0 As Point = RectNota0.Location
         Dim RectNota1 As New Rectangle(PontoNota1, TamanhoNota)
         Dim RectAcid1 As New Rectangle(PontoAcid1, TamanhoAcid)
-        Dim LocNota1 As Point = RectNota1.Location
         Dim RectNota2 As New Rectangle(PontoNota2, TamanhoNota)
         Dim RectAcid2 As New Rectangle(PontoAcid2, TamanhoAcid)
-        Dim LocNota2 As Point = RectNota2.Location
         Dim RectNota3 As New Rectangle(PontoNota3, TamanhoNota)
         Dim RectAcid3 As New Rectangle(PontoAcid3, TamanhoAcid)
-        Dim LocNota3 As Point = RectNota3.Location
         ' Slot index for a 20 px column grid starting at x = 40. For x = 100, (100-40)/20 = 3.
         ' CInt rounds halves to even.
         Dim IndiceMem As Integer = CInt((CoordenadaXInf - 40) / 20)
         Dim LarguraMem As Integer = EspassamentoEntreNotas * MemMáxima
         ' LarguraMem must be positive. This runs outside the Try, so a zero EspassamentoEntreNotas
         ' or MemMáxima throws from here.
-        Dim NumVoltas As Integer = CInt(Math.Floor(CDbl(CoordenadaXInf) / CDbl(LarguraMem)))
+        Dim NumVoltas As Integer = CInt(Math.Floor(CoordenadaXInf / LarguraMem))
         ' Resto is x modulo LarguraMem. With spacing 20 and MemMáxima 50, LarguraMem is 1000, and
         ' x = 1060 gives NumVoltas 1, Resto 60, slot 3.
         Dim Resto As Integer = CoordenadaXInf - LarguraMem * NumVoltas
@@ -238,88 +233,88 @@ Partial Public Class SongWriter
                 ' Offsets used per entry: 1 is 0,4,7; 2 is 0,5,8; 3 is 0,4,6; 4 is 0,4,7,9; 5 is
                 ' 0,4,7,10; 6 is 0,3,7; 7 is 0,3,8; 8 is 0,3,6; 9 is 0,3,7,9; 10 is 0,3,7,10.
                 Case ChordsName = NamedChords(1)
-                    PlayMusicalChords(CByte(RelevantNotes1), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes5), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes8), VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes1, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes5, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes8, VolumeKey, Octave)
                     lblChordscKey(RelevantNotes1).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes5).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes8).BackColor = Color.Gray
                     AfixaçãoEmPautaAcordesTernáriosEmBloco(RelevantNotes1, RelevantNotes5, RelevantNotes8)
                 Case ChordsName = NamedChords(2)
-                    PlayMusicalChords(CByte(RelevantNotes1), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes6), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes9), VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes1, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes6, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes9, VolumeKey, Octave)
                     lblChordscKey(RelevantNotes1).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes6).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes9).BackColor = Color.Gray
                     AfixaçãoEmPautaAcordesTernáriosEmBloco(RelevantNotes1, RelevantNotes6, RelevantNotes9)
                 Case ChordsName = NamedChords(3)
-                    PlayMusicalChords(CByte(RelevantNotes1), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes5), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes7), VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes1, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes5, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes7, VolumeKey, Octave)
                     lblChordscKey(RelevantNotes1).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes5).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes7).BackColor = Color.Gray
                     AfixaçãoEmPautaAcordesTernáriosEmBloco(RelevantNotes1, RelevantNotes5, RelevantNotes7)
                 Case ChordsName = NamedChords(4)
-                    PlayMusicalChords(CByte(RelevantNotes1), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes5), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes8), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes10), VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes1, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes5, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes8, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes10, VolumeKey, Octave)
                     lblChordscKey(RelevantNotes1).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes5).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes8).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes10).BackColor = Color.Gray
                     AfixaçãoEmPautaAcordesQuaternáriosEmBloco(RelevantNotes1, RelevantNotes5, RelevantNotes8, RelevantNotes10)
                 Case ChordsName = NamedChords(5)
-                    PlayMusicalChords(CByte(RelevantNotes1), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes5), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes8), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes11), VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes1, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes5, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes8, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes11, VolumeKey, Octave)
                     lblChordscKey(RelevantNotes1).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes5).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes8).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes11).BackColor = Color.Gray
                     AfixaçãoEmPautaAcordesQuaternáriosEmBloco(RelevantNotes1, RelevantNotes5, RelevantNotes8, RelevantNotes11)
                 Case ChordsName = NamedChords(6)
-                    PlayMusicalChords(CByte(RelevantNotes1), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes4), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes8), VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes1, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes4, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes8, VolumeKey, Octave)
                     lblChordscKey(RelevantNotes1).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes4).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes8).BackColor = Color.Gray
                     AfixaçãoEmPautaAcordesTernáriosEmBloco(RelevantNotes1, RelevantNotes4, RelevantNotes8)
                 Case ChordsName = NamedChords(7)
-                    PlayMusicalChords(CByte(RelevantNotes1), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes4), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes9), VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes1, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes4, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes9, VolumeKey, Octave)
                     lblChordscKey(RelevantNotes1).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes4).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes9).BackColor = Color.Gray
                     AfixaçãoEmPautaAcordesTernáriosEmBloco(RelevantNotes1, RelevantNotes4, RelevantNotes9)
                 Case ChordsName = NamedChords(8)
-                    PlayMusicalChords(CByte(RelevantNotes1), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes4), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes7), VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes1, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes4, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes7, VolumeKey, Octave)
                     lblChordscKey(RelevantNotes1).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes4).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes7).BackColor = Color.Gray
                     AfixaçãoEmPautaAcordesTernáriosEmBloco(RelevantNotes1, RelevantNotes4, RelevantNotes7)
                 Case ChordsName = NamedChords(9)
-                    PlayMusicalChords(CByte(RelevantNotes1), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes4), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes8), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes10), VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes1, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes4, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes8, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes10, VolumeKey, Octave)
                     lblChordscKey(RelevantNotes1).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes4).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes8).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes10).BackColor = Color.Gray
                     AfixaçãoEmPautaAcordesQuaternáriosEmBloco(RelevantNotes1, RelevantNotes4, RelevantNotes8, RelevantNotes10)
                 Case ChordsName = NamedChords(10)
-                    PlayMusicalChords(CByte(RelevantNotes1), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes4), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes8), VolumeKey, Octave)
-                    PlayMusicalChords(CByte(RelevantNotes11), VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes1, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes4, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes8, VolumeKey, Octave)
+                    PlayMusicalChords(RelevantNotes11, VolumeKey, Octave)
                     lblChordscKey(RelevantNotes1).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes4).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes8).BackColor = Color.Gray
@@ -327,9 +322,9 @@ Partial Public Class SongWriter
                     AfixaçãoEmPautaAcordesQuaternáriosEmBloco(RelevantNotes1, RelevantNotes4, RelevantNotes8, RelevantNotes11)
             End Select
         ElseIf Not VerifyChordsExist Then
-            DesignaçãoDaNotaPianoInf(CByte(Indice))
+            DesignaçãoDaNotaPianoInf(Indice)
             ObtençãoCoordenadaYInf(NotaChords, CoordenadaXInf)
-            PlayMusicalChords(CByte(Indice), VolumeKey, Octave)
+            PlayMusicalChords(Indice, VolumeKey, Octave)
         End If
     End Sub
 

@@ -6,7 +6,7 @@ Partial Public Class SongWriter
         ' statement still runs, so one failing release or recolour does not stop the rest.
         On Error Resume Next
 
-        Dim KeyCheck As Byte = CByte(KeyChords(e.KeyCode))
+        Dim KeyCheck As Byte = KeyChords(e.KeyCode)
         ' RelevantNotesN is the pressed key index plus N-1 semitones. Each Case below picks which
         ' offsets form the chord. A note left sounding on a key not released here keeps sounding.
         RelevantNotes1 = KeyCheck
@@ -310,7 +310,7 @@ Partial Public Class SongWriter
         ' Packs a MIDI short message into one Integer: status in the low byte, note in the second
         ' byte, velocity in the third. 144 (0x90) is note-on for channel 0. Example: key 1, octave
         ' 2, volume 100 gives note 46, and 100*65536 + 46*256 + 144 = 6565520.
-        intMsgChords = (Volume * Convert.ToInt32("10000", 16)) + (NoteChords * Convert.ToInt32("100", 16)) + 144
+        intMsgChords = (Volume * &H10000) + (NoteChords * &H100) + 144
         Return NativeMethods.midiOutShortMsg(hMidiOut, intMsgChords)
     End Function
     Function OffMusicalNoteChords(ByVal NoteChords As Integer, ByVal bOct As Integer) As Boolean
@@ -318,14 +318,14 @@ Partial Public Class SongWriter
         ' 128 (0x80) is note-off on channel 0, with the velocity byte left at 0. The note must be
         ' worked out exactly as in PlayMusicalChords, or the sounding note is not the one
         ' released.
-        intMsgChords = (NoteChords * Convert.ToInt32("100", 16)) + 128
+        intMsgChords = (NoteChords * &H100) + 128
         Return NativeMethods.midiOutShortMsg(hMidiOut, intMsgChords)
     End Function
     Function ChangeInstrumentChords(ByVal Instrument2InMemory As Integer) As Boolean
         ' 192 (0xC0) is program change on channel 0, with the instrument number in the second
         ' byte. The solo functions send on the same channel, so whichever instrument was sent last
         ' applies to the next note.
-        intMsgChords = (Instrument2InMemory * Convert.ToInt32("100", 16)) + 192
+        intMsgChords = (Instrument2InMemory * &H100) + 192
         Return NativeMethods.midiOutShortMsg(hMidiOut, intMsgChords)
     End Function
     Public Sub CreateMusicalKeyBoard()
@@ -443,7 +443,7 @@ Partial Public Class SongWriter
         Note += (21 + (12 * bOct))
         ' Same layout as the chord message: velocity times 65536, note times 256, plus 144 for
         ' note-on on channel 0.
-        intMsg = (Volume * Convert.ToInt32("10000", 16)) + (Note * Convert.ToInt32("100", 16)) + 144
+        intMsg = (Volume * &H10000) + (Note * &H100) + 144
         Return NativeMethods.midiOutShortMsg(hMidiOut, intMsg)
 
     End Function
@@ -451,11 +451,11 @@ Partial Public Class SongWriter
         Note += (21 + (12 * bOct))
         ' Note-off on channel 0. The note must match the one computed in PlayMusicalNote for the
         ' same index and octave.
-        intMsg = (Note * Convert.ToInt32("100", 16)) + 128
+        intMsg = (Note * &H100) + 128
         Return NativeMethods.midiOutShortMsg(hMidiOut, intMsg)
     End Function
     Function ChangeInstrument(ByVal instCode As Integer) As Boolean
-        intMsg = (instCode * Convert.ToInt32("100", 16)) + 192
+        intMsg = (instCode * &H100) + 192
         Return NativeMethods.midiOutShortMsg(hMidiOut, intMsg)
     End Function
     Function Key(keycode As Integer) As Integer

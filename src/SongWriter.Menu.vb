@@ -431,15 +431,12 @@ Erro:       MsgBox("Erro detectado na  sub MatrizDasNotasAdicionadasManualmente.
             UltimaNotaMusical = MatSomDragDrop(I)
             Dim MemeString As String = MatNotasDragDrop(I)
 
-            Dim GrG As Graphics = GrafPautaComPorVezesAsNotasAdicionadas
             GrafPautaComPorVezesAsNotasAdicionadas.DrawImage(MyCharImage, PosDraw)
             BackGroundcolorID.DrawImage(MyCharImage, PosDraw)
             ' The image reaches the RichTextBox through the system clipboard, so whatever the user
             ' had copied is replaced.
             Clipboard.SetImage(PautaComPorVezesAsNotasAdicionadas)
 
-            GrG = Nothing
-            Dim BG1 As Graphics = BackGroundcolorID
             Try
 
                 '****6**COLA A DRAWED NOTE   NA PAUTA 
@@ -460,7 +457,6 @@ Erro:       MsgBox("Erro detectado na  sub MatrizDasNotasAdicionadasManualmente.
                 End If
 
             End Try
-            BG1 = Nothing
             ' Characters 6 and 7 decide the sound: "CS" plays and then stops the note, "SS" only
             ' waits. Any other code is drawn without a pause.
             If Mid(MemeString, 6, 2) = "CS" Then

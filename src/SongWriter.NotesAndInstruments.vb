@@ -166,7 +166,6 @@ err:
                               ByVal AcidBemol As Boolean)
 
         Dim alturaSemibreve As Integer = My.Resources._001nCSSemiBreve.Height
-        Dim larguraSemibreve As Integer = My.Resources._001nCSSemiBreve.Width
         Dim alturaSustenido As Integer = My.Resources._000wSSSus.Height
         ' The note is centred on Y by subtracting half the icon height: a 32-pixel icon at Y 100
         ' gets its top at 84. The boxes are fixed at 24x32 and 20x20, and DrawIcon scales each
@@ -179,9 +178,7 @@ err:
         Dim objectoRect As Rectangle = New Rectangle(Posição1, Dimensão)
         Dim objectoRect2 As Rectangle = New Rectangle(Posição2, Dimensão2)
 
-        Dim objectoPontoIno As Point
         Dim MemPautaPosXnaMem As Integer
-        objectoPontoIno = objectoRect.Location
         ' Slot index from X: X 140 gives (140 - 40) / 20 = 5. CInt rounds halves to even, so X 50
         ' gives 0 and X 70 gives 2.
         MemPautaPosXnaMem = CInt((CoordenadaXSup - 40) / 20)                     'Linha de Cod adicionada
@@ -262,7 +259,6 @@ err:
                           ByVal AcidBemol As Boolean)
 
         Dim alturaSemibreve As Integer = My.Resources._001nCSSemiBreve.Height
-        Dim larguraSemibreve As Integer = My.Resources._001nCSSemiBreve.Width
         Dim alturaSustenido As Integer = My.Resources._000wSSSus.Height
 
         Dim Posição1 As Point = New Point(CoordenadaXInf + EspassamentoEntreNotas, CoordenadaY2 - (alturaSemibreve / 2))
@@ -272,9 +268,7 @@ err:
         Dim objectoRect As Rectangle = New Rectangle(Posição1, Dimensão)
         Dim objectoRect2 As Rectangle = New Rectangle(Posição2, Dimensão2)
 
-        Dim objectoPontoIno As Point
         Dim MemPautaPosXnaMem As Integer
-        objectoPontoIno = objectoRect.Location
         ' Same slot arithmetic as above: X 140 gives slot 5.
         MemPautaPosXnaMem = CInt((CoordenadaXInf - 40) / 20)                        'Linha de Cod adicionada
         Dim EsppXQunotas As Integer = EspassamentoEntreNotas * MemMáxima           '200

@@ -209,7 +209,7 @@ Partial Public Class SongWriter
         MyCharName = CharLabel(MyIndex).Name
         ' The drag data is a copy of the palette image, so the label's own image is not handed
         ' out.
-        Dim bmp1 As Bitmap = New Bitmap(CType(CharLabel(MyIndex).Image, Bitmap))
+        Dim bmp1 As Bitmap = New Bitmap(CharLabel(MyIndex).Image)
         Bmp = bmp1.Clone
 
         IsClicked = True

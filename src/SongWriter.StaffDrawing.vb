@@ -192,7 +192,6 @@ ERR:    MsgBox("Detectado Erro na Function Designação da Nota  ....." & ErrorT
         ' below comes from the picture box size. Anything past the bitmap edge is clipped.
         Dim PautaBitmap As New Bitmap(ComprimentoDaPauta, AlturaDaPauta)
         PautaBitmap.MakeTransparent()
-        Dim RectPauta As New Rectangle(PautaPictureBox.Location.X, PautaPictureBox.Location.Y, PautaPictureBox.Width, PautaPictureBox.Height)
         Dim G As Graphics = Graphics.FromImage(PautaBitmap)
 
         With G
@@ -202,10 +201,7 @@ ERR:    MsgBox("Detectado Erro na Function Designação da Nota  ....." & ErrorT
                 ' px box puts the lines at y = 10, 20 … 300.
                 Dim EspaçoSup As Integer = CInt(PautaPictureBox.Height / 6 / 5)
                 Dim EspaçoInf As Integer = CInt(PautaPictureBox.Height / 6 / 5)
-                Dim AlturaSecção As Integer = CInt(PautaPictureBox.Height / 6)
-                Dim MeioPauta As Integer = CInt(2.5 * PautaPictureBox.Height / 6)
                 Dim X1, X2, Y1, Y2 As Integer
-                Dim Valores(100) As Decimal
                 Dim LinhasY(30) As Integer
                 Dim AlturaSol, LarguraSol, AlturaFa, LarguraFa As Integer
 
@@ -319,17 +315,13 @@ ERR:    MsgBox("Detectado Erro na Function Designação da Nota  ....." & ErrorT
         ' or clef positions has to be made in all three drawing methods to keep them matching.
         Dim PautaBitmap As New Bitmap(ComprimentoDaPauta, AlturaDaPauta)
         PautaBitmap.MakeTransparent()
-        Dim RectPauta As New Rectangle(PautaPictureBox.Location.X, PautaPictureBox.Location.Y, PautaPictureBox.Width, PautaPictureBox.Height)
         Dim G As Graphics = Graphics.FromImage(PautaBitmap)
 
         With G
             Try
                 Dim EspaçoSup As Integer = CInt(PautaPictureBox.Height / 6 / 5)
                 Dim EspaçoInf As Integer = CInt(PautaPictureBox.Height / 6 / 5)
-                Dim AlturaSecção As Integer = CInt(PautaPictureBox.Height / 6)
-                Dim MeioPauta As Integer = CInt(2.5 * PautaPictureBox.Height / 6)
                 Dim X1, X2, Y1, Y2 As Integer
-                Dim Valores(100) As Decimal
                 Dim LinhasY(30) As Integer
                 Dim AlturaSol, LarguraSol, AlturaFa, LarguraFa As Integer
 
@@ -430,17 +422,13 @@ ERR:    MsgBox("Detectado Erro na Function Designação da Nota  ....." & ErrorT
         ' clipboard into PautaRichTextBox instead of becoming BackgroundImage.
         Dim PautaBitmap As New Bitmap(ComprimentoDaPauta, AlturaDaPauta)
         PautaBitmap.MakeTransparent()
-        Dim RectPauta As New Rectangle(PautaPictureBox.Location.X, PautaPictureBox.Location.Y, PautaPictureBox.Width, PautaPictureBox.Height)
         Dim G As Graphics = Graphics.FromImage(PautaBitmap)
 
         With G
             Try
                 Dim EspaçoSup As Integer = CInt(PautaPictureBox.Height / 6 / 5)
                 Dim EspaçoInf As Integer = CInt(PautaPictureBox.Height / 6 / 5)
-                Dim AlturaSecção As Integer = CInt(PautaPictureBox.Height / 6)
-                Dim MeioPauta As Integer = CInt(2.5 * PautaPictureBox.Height / 6)
                 Dim X1, X2, Y1, Y2 As Integer
-                Dim Valores(100) As Decimal
                 Dim LinhasY(30) As Integer
                 Dim AlturaSol, LarguraSol, AlturaFa, LarguraFa As Integer
 

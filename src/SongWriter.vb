@@ -163,15 +163,13 @@ ErrorHandler:
 
         ElseIf ModeKeysDown = "Chords" Then
 
-            Dim Mystery As Integer
             Dim Indexblc As Integer
             For Indexblc = 1 To 11
                 ' A grey 150,150,150 background marks the chosen chord label. Only indexes 1 to 11
                 ' are scanned and the last match wins. If none matches, KeyChordsName keeps its
                 ' earlier value.
                 If lblChords(Indexblc).BackColor = Color.FromArgb(150, 150, 150) Then
-                    Mystery = Indexblc
-                    KeyChordsName = lblChords(Mystery).Text
+                    KeyChordsName = lblChords(Indexblc).Text
                 End If
             Next
 
@@ -209,8 +207,6 @@ ErrorHandler:
 
     Private Sub SongWriter_KeyUp(sender As Object, e As KeyEventArgs)
 
-        Dim Mystery As Integer
-
         ' As in KeyDown, an empty mode is released like Solo.
         If ModeKeysDown = "Solo" Or ModeKeysDown = "" Then
 
@@ -243,8 +239,7 @@ ErrorHandler:
             Dim Indexblc As Integer
             For Indexblc = 1 To 11
                 If lblChords(Indexblc).BackColor = Color.FromArgb(150, 150, 150) Then
-                    Mystery = Indexblc
-                    KeyChordsName = lblChords(Mystery).Text
+                    KeyChordsName = lblChords(Indexblc).Text
                 End If
             Next
 
