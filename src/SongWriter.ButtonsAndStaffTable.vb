@@ -163,13 +163,13 @@ Partial Public Class SongWriter
         Dim MemóriaPautaPianoSupC(0 To ColCount - 1) As String  'inicialização da memória das posições y da pauta
         Dim MemóriaPautaPianoInfC(0 To ColCount - 1) As String
 
-        ' With AlturaDaPauta = 300, Um8Pauta = 10, Um9Pauta = 100 and Um3ºPauta = 200 - 20 = 180.
-        ' The / results are rounded back to Integer. In RSolBaixo, \ binds tighter than +, so
-        ' RSolBaixo = 300 + 10 \ 2 = 305.
-        Dim Um8Pauta As Integer = AlturaDaPauta / 30
-        Dim Um9Pauta As Integer = AlturaDaPauta / 3
-        Dim Um3ºPauta As Integer = (2 * AlturaDaPauta / 3) - 2 * Um8Pauta
-        Dim RSolBaixo As Integer = AlturaDaPauta + 1 * Um8Pauta \ 2
+        ' With AlturaDaPauta = 300, EspaçoEntreLinhas = 10, TerçoDaPauta = 100 and BaseDaPautaSup =
+        ' 200 - 20 = 180. The / results are rounded back to Integer. In RSolBaixo, \ binds tighter
+        ' than +, so RSolBaixo = 300 + 10 \ 2 = 305.
+        Dim EspaçoEntreLinhas As Integer = AlturaDaPauta / 30
+        Dim TerçoDaPauta As Integer = AlturaDaPauta / 3
+        Dim BaseDaPautaSup As Integer = (2 * AlturaDaPauta / 3) - 2 * EspaçoEntreLinhas
+        Dim RSolBaixo As Integer = AlturaDaPauta + 1 * EspaçoEntreLinhas \ 2
 
         Dim VetorDeYnotasPSupC(0 To ColCount - 1) As Int16   ' inicial de todos os y-s
         Dim MsgBoxTextSup As String = Nothing
@@ -182,7 +182,7 @@ Partial Public Class SongWriter
         Dim Escala As Int16
         For i As Integer = 1 To ColCount - 1
 
-            Escala = 1 * Um8Pauta / 2 * (Num - 1)
+            Escala = 1 * EspaçoEntreLinhas / 2 * (Num - 1)
 
             Dim OctaveChar As String
             ' The octave digit sits at position 4 of the name. It is one position later after a
@@ -213,48 +213,48 @@ Partial Public Class SongWriter
             ' alone. Num counts heights upward, 7 per octave.
             If i = 1 + 12 * Oitava Or i = 2 + 12 * Oitava Then
                 Num = 1 + 7 * Oitava
-                Escala = 1 * Um8Pauta / 2 * (Num - 1)
-                ' Each height step is Um8Pauta / 2 pixels, and y shrinks as Num grows, so higher
-                ' columns sit higher on screen. For example, with Um8Pauta = 10, column 15 with
-                ' octave digit 2 gives Oitava = 1, Num = 9, Escala = 40 and y = 180 - 40 -
-                ' CorrecçãoYPautaS.
-                VetorDeYnotasPSupC(i) = Um3ºPauta - Escala - CorrecçãoYPautaS
+                Escala = 1 * EspaçoEntreLinhas / 2 * (Num - 1)
+                ' Each height step is EspaçoEntreLinhas / 2 pixels, and y shrinks as Num grows, so
+                ' higher columns sit higher on screen. For example, with EspaçoEntreLinhas = 10,
+                ' column 15 with octave digit 2 gives Oitava = 1, Num = 9, Escala = 40 and y = 180 -
+                ' 40 - CorrecçãoYPautaS.
+                VetorDeYnotasPSupC(i) = BaseDaPautaSup - Escala - CorrecçãoYPautaS
             End If
             If i = 3 + 12 * Oitava Or i = 4 + 12 * Oitava Then
                 Num = 2 + 7 * Oitava
-                Escala = 1 * Um8Pauta / 2 * (Num - 1)
-                VetorDeYnotasPSupC(i) = Um3ºPauta - Escala - CorrecçãoYPautaS
+                Escala = 1 * EspaçoEntreLinhas / 2 * (Num - 1)
+                VetorDeYnotasPSupC(i) = BaseDaPautaSup - Escala - CorrecçãoYPautaS
             End If
             If i = 5 + 12 * Oitava Then
                 Num = 3 + 7 * Oitava
-                Escala = 1 * Um8Pauta / 2 * (Num - 1)
-                VetorDeYnotasPSupC(i) = Um3ºPauta - Escala - CorrecçãoYPautaS
+                Escala = 1 * EspaçoEntreLinhas / 2 * (Num - 1)
+                VetorDeYnotasPSupC(i) = BaseDaPautaSup - Escala - CorrecçãoYPautaS
             End If
             If i = 6 + 12 * Oitava Or i = 7 + 12 * Oitava Then
                 Num = 4 + 7 * Oitava
-                Escala = 1 * Um8Pauta / 2 * (Num - 1)
-                VetorDeYnotasPSupC(i) = Um3ºPauta - Escala - CorrecçãoYPautaS
+                Escala = 1 * EspaçoEntreLinhas / 2 * (Num - 1)
+                VetorDeYnotasPSupC(i) = BaseDaPautaSup - Escala - CorrecçãoYPautaS
             End If
             If i = 8 + 12 * Oitava Or i = 9 + 12 * Oitava Then
                 Num = 5 + 7 * Oitava
-                Escala = 1 * Um8Pauta / 2 * (Num - 1)
-                VetorDeYnotasPSupC(i) = Um3ºPauta - Escala - CorrecçãoYPautaS
+                Escala = 1 * EspaçoEntreLinhas / 2 * (Num - 1)
+                VetorDeYnotasPSupC(i) = BaseDaPautaSup - Escala - CorrecçãoYPautaS
             End If
 
 
             If i = 10 + 12 * Oitava Or i = 11 + 12 * Oitava Then
                 Num = 6 + 7 * Oitava
-                Escala = 1 * Um8Pauta / 2 * (Num - 1)
-                VetorDeYnotasPSupC(i) = Um3ºPauta - Escala - CorrecçãoYPautaS
+                Escala = 1 * EspaçoEntreLinhas / 2 * (Num - 1)
+                VetorDeYnotasPSupC(i) = BaseDaPautaSup - Escala - CorrecçãoYPautaS
             End If
 
             If i = 12 + 12 * Oitava Then
                 Num = 7 + 7 * Oitava
-                Escala = 1 * Um8Pauta / 2 * (Num - 1)
-                VetorDeYnotasPSupC(i) = Um3ºPauta - Escala - CorrecçãoYPautaS
+                Escala = 1 * EspaçoEntreLinhas / 2 * (Num - 1)
+                VetorDeYnotasPSupC(i) = BaseDaPautaSup - Escala - CorrecçãoYPautaS
             End If
-            ' Heights outside 0 to Um3ºPauta become -5, a value outside that range.
-            If VetorDeYnotasPSupC(i) < 0 Or VetorDeYnotasPSupC(i) > Um3ºPauta Then
+            ' Heights outside 0 to BaseDaPautaSup become -5, a value outside that range.
+            If VetorDeYnotasPSupC(i) < 0 Or VetorDeYnotasPSupC(i) > BaseDaPautaSup Then
                 VetorDeYnotasPSupC(i) = -5
             End If
             MemóriaPautaPianoSupC(i) = VetorDeYnotasPSupC(i)
@@ -270,7 +270,7 @@ Partial Public Class SongWriter
         ' matches keeps its upper-staff height until the range check.
         For i As Integer = 1 To ColCount - 1
 
-            Escala1 = 1 * Um8Pauta / 2 * (Num1 - 1)
+            Escala1 = 1 * EspaçoEntreLinhas / 2 * (Num1 - 1)
 
             Dim OctaveChar As String
             OctaveChar = Mid(OrdemDasNotasComSustenidos(i), 4, 1)
@@ -289,43 +289,43 @@ Partial Public Class SongWriter
             End If
             If i = 1 + 12 * Oitava1 Or i = 2 + 12 * Oitava1 Then
                 Num1 = 1 + 7 * Oitava1
-                Escala1 = 1 * Um8Pauta / 2 * (Num1 - 1)
+                Escala1 = 1 * EspaçoEntreLinhas / 2 * (Num1 - 1)
                 VetorDeYnotasPSupC(i) = RSolBaixo - Escala1 - CorrecçãoYPautaI
             End If
             If i = 3 + 12 * Oitava1 Or i = 4 + 12 * Oitava1 Then
                 Num1 = 2 + 7 * Oitava1
-                Escala1 = 1 * Um8Pauta / 2 * (Num1 - 1)
+                Escala1 = 1 * EspaçoEntreLinhas / 2 * (Num1 - 1)
                 VetorDeYnotasPSupC(i) = RSolBaixo - Escala1 - CorrecçãoYPautaI
             End If
             If i = 5 + 12 * Oitava1 Then
                 Num1 = 3 + 7 * Oitava1
-                Escala1 = 1 * Um8Pauta / 2 * (Num1 - 1)
+                Escala1 = 1 * EspaçoEntreLinhas / 2 * (Num1 - 1)
                 VetorDeYnotasPSupC(i) = RSolBaixo - Escala1 - CorrecçãoYPautaI
             End If
             If i = 6 + 12 * Oitava1 Or i = 7 + 12 * Oitava1 Then
                 Num1 = 4 + 7 * Oitava1
-                Escala1 = 1 * Um8Pauta / 2 * (Num1 - 1)
+                Escala1 = 1 * EspaçoEntreLinhas / 2 * (Num1 - 1)
                 VetorDeYnotasPSupC(i) = RSolBaixo - Escala1 - CorrecçãoYPautaI
             End If
             If i = 8 + 12 * Oitava1 Or i = 9 + 12 * Oitava1 Then
                 Num1 = 5 + 7 * Oitava1
-                Escala1 = 1 * Um8Pauta / 2 * (Num1 - 1)
+                Escala1 = 1 * EspaçoEntreLinhas / 2 * (Num1 - 1)
                 VetorDeYnotasPSupC(i) = RSolBaixo - Escala1 - CorrecçãoYPautaI
             End If
 
             If i = 10 + 12 * Oitava1 Or i = 11 + 12 * Oitava1 Then
                 Num1 = 6 + 7 * Oitava1
-                Escala1 = 1 * Um8Pauta / 2 * (Num1 - 1)
+                Escala1 = 1 * EspaçoEntreLinhas / 2 * (Num1 - 1)
                 VetorDeYnotasPSupC(i) = RSolBaixo - Escala1 - CorrecçãoYPautaI
             End If
             If i = 12 + 12 * Oitava1 Then
                 Num1 = 7 + 7 * Oitava1
-                Escala1 = 1 * Um8Pauta / 2 * (Num1 - 1)
+                Escala1 = 1 * EspaçoEntreLinhas / 2 * (Num1 - 1)
                 VetorDeYnotasPSupC(i) = RSolBaixo - Escala1 - CorrecçãoYPautaI
             End If
-            ' Heights outside Um9Pauta to AlturaDaPauta become RSolBaixo + 5, which lies above
-            ' AlturaDaPauta whenever Um8Pauta is not negative.
-            If VetorDeYnotasPSupC(i) < Um9Pauta Or VetorDeYnotasPSupC(i) > AlturaDaPauta Then
+            ' Heights outside TerçoDaPauta to AlturaDaPauta become RSolBaixo + 5, which lies above
+            ' AlturaDaPauta whenever EspaçoEntreLinhas is not negative.
+            If VetorDeYnotasPSupC(i) < TerçoDaPauta Or VetorDeYnotasPSupC(i) > AlturaDaPauta Then
                 VetorDeYnotasPSupC(i) = RSolBaixo + 5
             End If
             MemóriaPautaPianoInfC(i) = VetorDeYnotasPSupC(i)
@@ -383,10 +383,10 @@ ERR1:
         Dim MemóriaPautaPianoSupC(0 To ColCount - 1) As String  'inicialização da memória das posições y da pauta
         Dim MemóriaPautaPianoInfC(0 To ColCount - 1) As String
 
-        Dim Um8Pauta As Integer = AlturaDaPauta / 30
-        Dim Um9Pauta As Integer = AlturaDaPauta / 3
-        Dim Um3ºPauta As Integer = (2 * AlturaDaPauta / 3) - 2 * Um8Pauta
-        Dim RSolBaixo As Integer = AlturaDaPauta + 1 * Um8Pauta \ 2
+        Dim EspaçoEntreLinhas As Integer = AlturaDaPauta / 30
+        Dim TerçoDaPauta As Integer = AlturaDaPauta / 3
+        Dim BaseDaPautaSup As Integer = (2 * AlturaDaPauta / 3) - 2 * EspaçoEntreLinhas
+        Dim RSolBaixo As Integer = AlturaDaPauta + 1 * EspaçoEntreLinhas \ 2
 
         Dim VetorDeYnotasPSupC(0 To ColCount - 1) As Int16   ' inicial de todos os y-s
         Dim MsgBoxTextSup As String = Nothing
@@ -397,7 +397,7 @@ ERR1:
         Dim Escala As Int16
         For i As Integer = 1 To ColCount - 1
 
-            Escala = 1 * Um8Pauta / 2 * (Num - 1)
+            Escala = 1 * EspaçoEntreLinhas / 2 * (Num - 1)
 
             Dim OctaveChar As String
             OctaveChar = Mid(OrdemDasNotasComBemóis(i), 4, 1)
@@ -420,43 +420,43 @@ ERR1:
             ' 7-8, 9-10 and 11-12 share a height.
             If i = 1 + 12 * Oitava Then ' dó
                 Num = 1 + 7 * Oitava
-                Escala = 1 * Um8Pauta / 2 * (Num - 1)
-                VetorDeYnotasPSupC(i) = Um3ºPauta - Escala - CorrecçãoYPautaS
+                Escala = 1 * EspaçoEntreLinhas / 2 * (Num - 1)
+                VetorDeYnotasPSupC(i) = BaseDaPautaSup - Escala - CorrecçãoYPautaS
             End If
             If i = 2 + 12 * Oitava Or i = 3 + 12 * Oitava Then
                 Num = 2 + 7 * Oitava
-                Escala = 1 * Um8Pauta / 2 * (Num - 1)
-                VetorDeYnotasPSupC(i) = Um3ºPauta - Escala - CorrecçãoYPautaS
+                Escala = 1 * EspaçoEntreLinhas / 2 * (Num - 1)
+                VetorDeYnotasPSupC(i) = BaseDaPautaSup - Escala - CorrecçãoYPautaS
             End If
             If i = 4 + 12 * Oitava Or i = 5 + 12 * Oitava Then
                 Num = 3 + 7 * Oitava
-                Escala = 1 * Um8Pauta / 2 * (Num - 1)
-                VetorDeYnotasPSupC(i) = Um3ºPauta - Escala - CorrecçãoYPautaS
+                Escala = 1 * EspaçoEntreLinhas / 2 * (Num - 1)
+                VetorDeYnotasPSupC(i) = BaseDaPautaSup - Escala - CorrecçãoYPautaS
             End If
             If i = 6 + 12 * Oitava Then
                 Num = 4 + 7 * Oitava
-                Escala = 1 * Um8Pauta / 2 * (Num - 1)
-                VetorDeYnotasPSupC(i) = Um3ºPauta - Escala - CorrecçãoYPautaS
+                Escala = 1 * EspaçoEntreLinhas / 2 * (Num - 1)
+                VetorDeYnotasPSupC(i) = BaseDaPautaSup - Escala - CorrecçãoYPautaS
             End If
 
             If i = 7 + 12 * Oitava Or i = 8 + 12 * Oitava Then
 
                 Num = 5 + 7 * Oitava
-                Escala = 1 * Um8Pauta / 2 * (Num - 1)
-                VetorDeYnotasPSupC(i) = Um3ºPauta - Escala - CorrecçãoYPautaS
+                Escala = 1 * EspaçoEntreLinhas / 2 * (Num - 1)
+                VetorDeYnotasPSupC(i) = BaseDaPautaSup - Escala - CorrecçãoYPautaS
 
             End If
             If i = 9 + 12 * Oitava Or i = 10 + 12 * Oitava Then
                 Num = 6 + 7 * Oitava
-                Escala = 1 * Um8Pauta / 2 * (Num - 1)
-                VetorDeYnotasPSupC(i) = Um3ºPauta - Escala - CorrecçãoYPautaS
+                Escala = 1 * EspaçoEntreLinhas / 2 * (Num - 1)
+                VetorDeYnotasPSupC(i) = BaseDaPautaSup - Escala - CorrecçãoYPautaS
             End If
             If i = 11 + 12 * Oitava Or i = 12 + 12 * Oitava Then
                 Num = 7 + 7 * Oitava
-                Escala = 1 * Um8Pauta / 2 * (Num - 1)
-                VetorDeYnotasPSupC(i) = Um3ºPauta - Escala - CorrecçãoYPautaS
+                Escala = 1 * EspaçoEntreLinhas / 2 * (Num - 1)
+                VetorDeYnotasPSupC(i) = BaseDaPautaSup - Escala - CorrecçãoYPautaS
             End If
-            If VetorDeYnotasPSupC(i) < 0 Or VetorDeYnotasPSupC(i) > Um3ºPauta Then
+            If VetorDeYnotasPSupC(i) < 0 Or VetorDeYnotasPSupC(i) > BaseDaPautaSup Then
                 VetorDeYnotasPSupC(i) = -5
             End If
             MemóriaPautaPianoSupC(i) = VetorDeYnotasPSupC(i)
@@ -470,7 +470,7 @@ ERR1:
         Dim Escala1 As Int16
         For i As Integer = 1 To ColCount - 1
 
-            Escala1 = 1 * Um8Pauta / 2 * (Num1 - 1)
+            Escala1 = 1 * EspaçoEntreLinhas / 2 * (Num1 - 1)
 
             Dim OctaveChar As String
             OctaveChar = Mid(OrdemDasNotasComBemóis(i), 4, 1)
@@ -489,40 +489,40 @@ ERR1:
             End If
             If i = 1 + 12 * Oitava1 Then
                 Num1 = 1 + 7 * Oitava1
-                Escala1 = 1 * Um8Pauta / 2 * (Num1 - 1)
+                Escala1 = 1 * EspaçoEntreLinhas / 2 * (Num1 - 1)
                 VetorDeYnotasPSupC(i) = RSolBaixo - Escala1 - CorrecçãoYPautaI
             End If
             If i = 2 + 12 * Oitava1 Or i = 3 + 12 * Oitava1 Then
                 Num1 = 2 + 7 * Oitava1
-                Escala1 = 1 * Um8Pauta / 2 * (Num1 - 1)
+                Escala1 = 1 * EspaçoEntreLinhas / 2 * (Num1 - 1)
                 VetorDeYnotasPSupC(i) = RSolBaixo - Escala1 - CorrecçãoYPautaI
             End If
             If i = 4 + 12 * Oitava1 Or i = 5 + 12 * Oitava1 Then
                 Num1 = 3 + 7 * Oitava1
-                Escala1 = 1 * Um8Pauta / 2 * (Num1 - 1)
+                Escala1 = 1 * EspaçoEntreLinhas / 2 * (Num1 - 1)
                 VetorDeYnotasPSupC(i) = RSolBaixo - Escala1 - CorrecçãoYPautaI
             End If
             If i = 6 + 12 * Oitava1 Then
                 Num1 = 4 + 7 * Oitava1
-                Escala1 = 1 * Um8Pauta / 2 * (Num1 - 1)
+                Escala1 = 1 * EspaçoEntreLinhas / 2 * (Num1 - 1)
                 VetorDeYnotasPSupC(i) = RSolBaixo - Escala1 - CorrecçãoYPautaI
             End If
             If i = 7 + 12 * Oitava1 Or i = 8 + 12 * Oitava1 Then
                 Num1 = 5 + 7 * Oitava1
-                Escala1 = 1 * Um8Pauta / 2 * (Num1 - 1)
+                Escala1 = 1 * EspaçoEntreLinhas / 2 * (Num1 - 1)
                 VetorDeYnotasPSupC(i) = RSolBaixo - Escala1 - CorrecçãoYPautaI
             End If
             If i = 9 + 12 * Oitava1 Or i = 10 + 12 * Oitava1 Then
                 Num1 = 6 + 7 * Oitava1
-                Escala1 = 1 * Um8Pauta / 2 * (Num1 - 1)
+                Escala1 = 1 * EspaçoEntreLinhas / 2 * (Num1 - 1)
                 VetorDeYnotasPSupC(i) = RSolBaixo - Escala1 - CorrecçãoYPautaI
             End If
             If i = 11 + 12 * Oitava1 Or i = 12 + 12 * Oitava1 Then
                 Num1 = 7 + 7 * Oitava1
-                Escala1 = 1 * Um8Pauta / 2 * (Num1 - 1)
+                Escala1 = 1 * EspaçoEntreLinhas / 2 * (Num1 - 1)
                 VetorDeYnotasPSupC(i) = RSolBaixo - Escala1 - CorrecçãoYPautaI
             End If
-            If VetorDeYnotasPSupC(i) < Um9Pauta Or VetorDeYnotasPSupC(i) > AlturaDaPauta Then
+            If VetorDeYnotasPSupC(i) < TerçoDaPauta Or VetorDeYnotasPSupC(i) > AlturaDaPauta Then
                 VetorDeYnotasPSupC(i) = RSolBaixo + 5
             End If
             MemóriaPautaPianoInfC(i) = VetorDeYnotasPSupC(i)

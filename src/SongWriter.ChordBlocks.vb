@@ -363,7 +363,7 @@ Partial Public Class SongWriter
 
         ' The same zero-divisor case throws here, ErrorHandler reports it, and the chord is not
         ' placed.
-        Dim MemMáximaMinus2 As Integer = (CoordenadaXInf - 40) / 20
+        Dim MemPautaPosXnaMem As Integer = (CoordenadaXInf - 40) / 20
 
         Dim EspassamentoEntreNotasMultMemória As Integer = EspassamentoEntreNotas * MemMáxima
 
@@ -383,24 +383,24 @@ Partial Public Class SongWriter
 
         Else
 
-            Dim XNotes(2) As Integer
+            Dim YNotasSus(2) As Integer
 
             ' Row 2 holds the vertical position each note is drawn at and is passed on as
             ' CoordenadaYSusChords*. A value that cannot convert to Integer raises and goes to
             ' ErrorHandler.
-            XNotes(0) = MemóriaPauta.Rows(2).Cells(Ternário1).Value
+            YNotasSus(0) = MemóriaPauta.Rows(2).Cells(Ternário1).Value
 
-            XNotes(1) = MemóriaPauta.Rows(2).Cells(Ternário2).Value
+            YNotasSus(1) = MemóriaPauta.Rows(2).Cells(Ternário2).Value
 
-            XNotes(2) = MemóriaPauta.Rows(2).Cells(Ternário3).Value
+            YNotasSus(2) = MemóriaPauta.Rows(2).Cells(Ternário3).Value
 
-            Dim YNotes(2) As Integer
+            Dim YNotasBem(2) As Integer
 
-            YNotes(0) = MemóriaPauta.Rows(5).Cells(Ternário1).Value
+            YNotasBem(0) = MemóriaPauta.Rows(5).Cells(Ternário1).Value
 
-            YNotes(1) = MemóriaPauta.Rows(5).Cells(Ternário2).Value
+            YNotasBem(1) = MemóriaPauta.Rows(5).Cells(Ternário2).Value
 
-            YNotes(2) = MemóriaPauta.Rows(5).Cells(Ternário3).Value
+            YNotasBem(2) = MemóriaPauta.Rows(5).Cells(Ternário3).Value
 
             Dim NotesStr(2) As String
 
@@ -468,7 +468,7 @@ Partial Public Class SongWriter
 
             ' The field CoordenadaXInf is passed as the horizontal position. The callee's
             ' parameter of the same name hides the field there.
-            ColocaçãoEmBlocoDosAcordesTernários(CoordenadaXInf, XNotes(0), AcidentesBooleanoSus(0), AcidentesBooleanoBem(0), XNotes(1), AcidentesBooleanoSus(1), AcidentesBooleanoBem(1), XNotes(2), AcidentesBooleanoSus(2), AcidentesBooleanoBem(2))
+            ColocaçãoEmBlocoDosAcordesTernários(CoordenadaXInf, YNotasSus(0), AcidentesBooleanoSus(0), AcidentesBooleanoBem(0), YNotasSus(1), AcidentesBooleanoSus(1), AcidentesBooleanoBem(1), YNotasSus(2), AcidentesBooleanoSus(2), AcidentesBooleanoBem(2))
 
         End If
 
@@ -490,7 +490,7 @@ ErrorHandler:
 
         On Error GoTo ErrorHandler
 
-        Dim MemMáximaMinus2 As Integer = (CoordenadaXInf - 40) / 20
+        Dim MemPautaPosXnaMem As Integer = (CoordenadaXInf - 40) / 20
 
         Dim EspassamentoEntreNotasMultMemória As Integer = EspassamentoEntreNotas * MemMáxima
 
@@ -508,25 +508,25 @@ ErrorHandler:
 
         Else
 
-            Dim XNotes(3) As Integer
+            Dim YNotasSus(3) As Integer
 
-            XNotes(0) = MemóriaPauta.Rows(2).Cells(Quaternário1).Value
+            YNotasSus(0) = MemóriaPauta.Rows(2).Cells(Quaternário1).Value
 
-            XNotes(1) = MemóriaPauta.Rows(2).Cells(Quaternário2).Value
+            YNotasSus(1) = MemóriaPauta.Rows(2).Cells(Quaternário2).Value
 
-            XNotes(2) = MemóriaPauta.Rows(2).Cells(Quaternário3).Value
+            YNotasSus(2) = MemóriaPauta.Rows(2).Cells(Quaternário3).Value
 
-            XNotes(3) = MemóriaPauta.Rows(2).Cells(Quaternário4).Value
+            YNotasSus(3) = MemóriaPauta.Rows(2).Cells(Quaternário4).Value
 
-            Dim YNotes(3) As Integer
+            Dim YNotasBem(3) As Integer
 
-            YNotes(0) = MemóriaPauta.Rows(5).Cells(Quaternário1).Value
+            YNotasBem(0) = MemóriaPauta.Rows(5).Cells(Quaternário1).Value
 
-            YNotes(1) = MemóriaPauta.Rows(5).Cells(Quaternário2).Value
+            YNotasBem(1) = MemóriaPauta.Rows(5).Cells(Quaternário2).Value
 
-            YNotes(2) = MemóriaPauta.Rows(5).Cells(Quaternário3).Value
+            YNotasBem(2) = MemóriaPauta.Rows(5).Cells(Quaternário3).Value
 
-            YNotes(3) = MemóriaPauta.Rows(5).Cells(Quaternário4).Value
+            YNotasBem(3) = MemóriaPauta.Rows(5).Cells(Quaternário4).Value
 
             Dim NotesStr(3) As String
 
@@ -596,7 +596,7 @@ ErrorHandler:
             End If
 
 
-            ColocaçãoEmBlocoDosAcordesQuaternários(CoordenadaXInf, XNotes(0), AcidentesBooleanoSus(0), AcidentesBooleanoBem(0), XNotes(1), AcidentesBooleanoSus(1), AcidentesBooleanoBem(1), XNotes(2), AcidentesBooleanoSus(2), AcidentesBooleanoBem(2), XNotes(3), AcidentesBooleanoSus(3), AcidentesBooleanoBem(3))
+            ColocaçãoEmBlocoDosAcordesQuaternários(CoordenadaXInf, YNotasSus(0), AcidentesBooleanoSus(0), AcidentesBooleanoBem(0), YNotasSus(1), AcidentesBooleanoSus(1), AcidentesBooleanoBem(1), YNotasSus(2), AcidentesBooleanoSus(2), AcidentesBooleanoBem(2), YNotasSus(3), AcidentesBooleanoSus(3), AcidentesBooleanoBem(3))
 
         End If
 
@@ -651,7 +651,7 @@ ErrorHandler:
         Dim rectangleSusDst2 As Rectangle = New Rectangle(NecCoord2, NecSzSus)
         Dim rectangleSzDst2 As Rectangle = New Rectangle(NecCoordSus2, NecSz)
 
-        Dim MemMáximaMinus2 As Integer = (CoordenadaXInf - 40) / 20
+        Dim MemPautaPosXnaMem As Integer = (CoordenadaXInf - 40) / 20
 
         ' If EspassamentoEntreNotas or MemMáxima is zero, the division below gives Infinity or
         ' NaN, and converting that to Integer throws before anything is drawn.
@@ -749,13 +749,13 @@ ErrorHandler:
                 ' 50 gives 0. Past the last slot the position wraps by EspassamentoEntreNotas *
                 ' MemMáxima. With 20 and 10 that is 200, so X = 260 leaves 60 and lands in slot 3.
                 ' MemPauta records the slot just written.
-                If MemMáximaMinus2 <= MemMáxima - 1 Then
+                If MemPautaPosXnaMem <= MemMáxima - 1 Then
 
                     ' The same Bitmap instance is both the visible background and the stored
                     ' snapshot, so disposing either one affects the other.
-                    BitmapMemPautaInf(MemMáximaMinus2) = NewPauta
+                    BitmapMemPautaInf(MemPautaPosXnaMem) = NewPauta
 
-                    MemPauta = MemMáximaMinus2
+                    MemPauta = MemPautaPosXnaMem
 
                 Else
 

@@ -329,16 +329,16 @@ Partial Public Class SongWriter
         Return NativeMethods.midiOutShortMsg(hMidiOut, intMsgChords)
     End Function
     Public Sub CreateMusicalKeyBoard()
-        Dim SuperiorPointWhiteKey As Point
+        Dim TamanhoBranca As Point
         ' These Points are used as sizes: white keys are 22 by 80 and black keys 12 by 50.
-        SuperiorPointWhiteKey = New Point(22, 80)
-        Dim SuperiorPointBlackKey As Point
-        SuperiorPointBlackKey = New Point(12, 50)
-        Dim InferiorPointWhiteKey As Point
-        InferiorPointWhiteKey = New Point(30, 300)
-        Dim InferiorPointBlackKey As Point
-        InferiorPointBlackKey = New Point(25, 300)
-        Dim CoordinateX As Integer
+        TamanhoBranca = New Point(22, 80)
+        Dim TamanhoPreta As Point
+        TamanhoPreta = New Point(12, 50)
+        Dim PosBranca As Point
+        PosBranca = New Point(30, 300)
+        Dim PosPreta As Point
+        PosPreta = New Point(25, 300)
+        Dim Deslocamento As Integer
         ' Index 0 of lblMuscKey is never filled; keys run from 1 to the last index.
         Dim NumberOfKeys As Integer = lblMuscKey.Count - 1
         For i = 1 To NumberOfKeys
@@ -346,12 +346,12 @@ Partial Public Class SongWriter
             With lblMuscKey(i)
                 .BorderStyle = BorderStyle.FixedSingle
                 If numKeysWhite.Contains(i) Then
-                    .Size = New Size(SuperiorPointWhiteKey)
+                    .Size = New Size(TamanhoBranca)
                     .BackColor = Color.White
                     ' White keys sit at x = 30 + 21 per earlier white key, y = 600. With a width
                     ' of 22, the borders of neighbouring keys overlap by one pixel.
-                    .Location = New Point(InferiorPointWhiteKey.X + CoordinateX, InferiorPointWhiteKey.Y + 300)
-                    CoordinateX += 21
+                    .Location = New Point(PosBranca.X + Deslocamento, PosBranca.Y + 300)
+                    Deslocamento += 21
                     .SendToBack()
 
                 End If
@@ -360,11 +360,11 @@ Partial Public Class SongWriter
                 ' location.
                 If numKeysBlack.Contains(i) Then
                     .BackColor = Color.Black
-                    .Size = New Size(SuperiorPointBlackKey)
-                    ' CoordinateX has already moved past the preceding white key. A black key
+                    .Size = New Size(TamanhoPreta)
+                    ' Deslocamento has already moved past the preceding white key. A black key
                     ' after the first white key therefore spans 46 to 58, across the edge of the
                     ' second white key at 51.
-                    .Location = New Point(InferiorPointBlackKey.X + CoordinateX, InferiorPointBlackKey.Y + 300)
+                    .Location = New Point(PosPreta.X + Deslocamento, PosPreta.Y + 300)
 
                 End If
 

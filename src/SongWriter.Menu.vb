@@ -396,7 +396,7 @@ Erro:       MsgBox("Erro detectado na  sub MatrizDasNotasAdicionadasManualmente.
         ' CreateGraphics draws straight onto the control surface. That drawing is not kept when
         ' the control repaints, so each symbol is also drawn on the bitmap that is pasted.
         Dim GrafPautaComPorVezesAsNotasAdicionadas As Graphics = PautaRichTextBox.CreateGraphics
-        Dim BackGroundcolorID As Graphics = Graphics.FromImage(PautaComPorVezesAsNotasAdicionadas)
+        Dim GrafBitmapColado As Graphics = Graphics.FromImage(PautaComPorVezesAsNotasAdicionadas)
 
         '**2***salta para o inicio da pauta  
         Me.VerticalScroll.Value = 0
@@ -432,7 +432,7 @@ Erro:       MsgBox("Erro detectado na  sub MatrizDasNotasAdicionadasManualmente.
             Dim MemeString As String = MatNotasDragDrop(I)
 
             GrafPautaComPorVezesAsNotasAdicionadas.DrawImage(MyCharImage, PosDraw)
-            BackGroundcolorID.DrawImage(MyCharImage, PosDraw)
+            GrafBitmapColado.DrawImage(MyCharImage, PosDraw)
             ' The image reaches the RichTextBox through the system clipboard, so whatever the user
             ' had copied is replaced.
             Clipboard.SetImage(PautaComPorVezesAsNotasAdicionadas)
@@ -452,7 +452,7 @@ Erro:       MsgBox("Erro detectado na  sub MatrizDasNotasAdicionadasManualmente.
                 '*7**Limpeza  das coordenadas  ...LOOP FINAL        
 
                 If I = NumItensAdicionados Then
-                    BackGroundcolorID.ResetClip()
+                    GrafBitmapColado.ResetClip()
 
                 End If
 
@@ -481,7 +481,7 @@ Erro:       MsgBox("Erro detectado na  sub MatrizDasNotasAdicionadasManualmente.
 
         Next I
         GrafPautaComPorVezesAsNotasAdicionadas.Dispose()
-        BackGroundcolorID.Dispose()
+        GrafBitmapColado.Dispose()
     End Sub
 
     'Partir  da pauta  mostrar a Matriz  EndOf  'Matriz de Consulta  MENUsTRIP
