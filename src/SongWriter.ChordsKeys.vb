@@ -308,7 +308,7 @@ Partial Public Class SongWriter
         ' The instrument is set again on every key press, before any note sounds, so each chord
         ' uses Instrument2InMemory.
         ChangeInstrumentChords(Instrument2InMemory)
-        CoordenadaXInf = CoordenadaXInf + 20
+        CoordenadaXInf = CoordenadaXInf + EspassamentoEntreNotas
         Dim numKey As Byte = KeyChords(e.KeyCode)
         ' numKey plus an Integer literal is computed as Integer, so the sums do not wrap at 255
         ' even though numKey is a Byte.

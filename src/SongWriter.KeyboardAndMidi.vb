@@ -393,7 +393,7 @@ Partial Public Class SongWriter
         DesignaçãoDaNotaPianoSup(Index)
         ' The staff position moves 20 pixels right on each press before the note is placed, so
         ' each press lands 20 further right than the last.
-        CoordenadaXSup += 20
+        CoordenadaXSup += EspassamentoEntreNotas
         ObtençãoCoordenadaYSup(NotaSolo, CoordenadaXSup)
         ' Index is narrowed to Byte here.
         PlayMusicalNote(Index, VolumeKey, Octave)

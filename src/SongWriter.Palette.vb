@@ -496,7 +496,7 @@ L0:
         ' After this increment the index tops out at 10, and SubMemPautaManual writes that slot,
         ' so BitmapMemPautaManual needs room for indexes 0 to 10. Once the index reaches 10, no
         ' later drop is stored.
-        If IndiceMemPautaManual >= 0 And IndiceMemPautaManual <= 9 Then
+        If IndiceMemPautaManual >= 0 And IndiceMemPautaManual <= MemMaxManual - 1 Then
             IndiceMemPautaManual += 1
             SubMemPautaManual(IndiceMemPautaManual)
         End If
@@ -504,11 +504,11 @@ L0:
     Private Sub SubMemPautaManual(ByVal IndiceMemPautaManual As Integer)
         On Error GoTo L0
         ' This subroutine intersepts the draging movement every time one is done.....
-        If IndiceMemPautaManual <= 10 Then
+        If IndiceMemPautaManual <= MemMaxManual Then
             BitmapMemPautaManual(IndiceMemPautaManual) = CType(PautaPictureBox.BackgroundImage, Bitmap)
             ' A new drop ends what Redo could bring back.
-            If IndiceMemPautaManual < 10 Then BitmapMemPautaManual(IndiceMemPautaManual + 1) = Nothing
-        ElseIf IndiceMemPautaManual > 10 Then
+            If IndiceMemPautaManual < MemMaxManual Then BitmapMemPautaManual(IndiceMemPautaManual + 1) = Nothing
+        ElseIf IndiceMemPautaManual > MemMaxManual Then
             IndiceMemPautaManual = 0
         End If
         ' We can have maximum of 10 imageas in memory
@@ -536,10 +536,10 @@ L0:
         On Error GoTo L0
         ' Redo accepts index 9 and moves to slot 10, the last one. Without a kept image after
         ' the one shown, nothing happens.
-        If IndiceMemPautaManual <= 9 AndAlso BitmapMemPautaManual(IndiceMemPautaManual + 1) IsNot Nothing Then ' Ten images of memory
+        If IndiceMemPautaManual <= MemMaxManual - 1 AndAlso BitmapMemPautaManual(IndiceMemPautaManual + 1) IsNot Nothing Then ' Ten images of memory
             IndiceMemPautaManual += 1
             PautaPictureBox.BackgroundImage = BitmapMemPautaManual(IndiceMemPautaManual)
-        ElseIf IndiceMemPautaManual > 9 Then
+        ElseIf IndiceMemPautaManual > MemMaxManual - 1 Then
             MsgBox("Atingiu o limite da  memória...")
         End If
         Exit Sub

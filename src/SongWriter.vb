@@ -157,7 +157,7 @@ ErrorHandler:
             DesignaçãoDaNotaPianoSup(KeySolo(e.KeyCode))
             ' The X position moves 20 pixels before Y is found. Starting from zero, the first note
             ' lands at X 20, the next at 40.
-            CoordenadaXSup += 20
+            CoordenadaXSup += EspassamentoEntreNotas
             ObtençãoCoordenadaYSup(NotaSolo, CoordenadaXSup)
             PlayMusicalNote(KeySolo(e.KeyCode), VolumeKey, Octave)
 
@@ -184,7 +184,7 @@ ErrorHandler:
                 VerifyChordsExist = False
 
                 DesignaçãoDaNotaPianoInf(KeyChords(e.KeyCode))
-                CoordenadaXInf += 20
+                CoordenadaXInf += EspassamentoEntreNotas
                 ObtençãoCoordenadaYInf(NotaChords, CoordenadaXInf)
                 PlayMusicalChords(KeyChords(e.KeyCode), VolumeKey, Octave)
 
@@ -395,7 +395,7 @@ ErrorHandler:
             .Clear()
             .BackColor = Color.Aquamarine
             .Height = AlturaDaPauta
-            .Width = 8000
+            .Width = ComprimentoDaPauta
             .Location = FlLayPanel2.Location
             .ScrollBars = RichTextBoxScrollBars.None 'Força a desativação da scrollBar.
             .BorderStyle = BorderStyle.None
@@ -457,7 +457,7 @@ ErrorHandler:
         With PautaPictureBox
             .Location = New Point(5, 305)
             .BackColor = Color.LightSkyBlue
-            .Width = 8000
+            .Width = ComprimentoDaPauta
             .Height = AlturaDaPauta
             .BringToFront()
             .Font = New Font("Arial", 8, FontStyle.Bold)
