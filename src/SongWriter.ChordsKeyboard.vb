@@ -7,38 +7,6 @@ Imports System.Drawing.Drawing2D
 Partial Public Class SongWriter
     Inherits System.Windows.Forms.Form
 
-    ' Pauta Inferior
-
-#Region " Criar Teclado "
-
-    ' Chords KeyBoard
-
-#End Region
-
-#Region " Instrumento Na Memória "
-
-    ' NamedChords 
-
-#End Region
-
-#Region " Obter Três Notas Relevantes do Modo Menor ou Maior a partir da Nota Base "
-
-    ' Modo Menor de Um Acorde
-
-#End Region
-
-#Region " Notas Chords             "
-
-#End Region
-
-#Region " Pauta Infrior "
-
-    ' Memória Máxima
-    ' Memória dos bitmaps
-    ' Número do Bitmap a ser carregado
-
-#End Region
-
     ''' <summary>
     ''' Draws a four-note chord as one block: all heads share one x, and each may carry a sharp or
     ''' flat. Then it stores a snapshot and scrolls. The parameter hides the field CoordenadaXInf,
