@@ -307,29 +307,19 @@ Partial Class SongWriter
 
     Dim PautaRichTextBox As RichTextBox
     Dim Andamento As Integer ' This variable deals with the rhythm/tempo of the piece to be played.
-    ' !!! Attention: Magic Number Code. !!!
-    ' !!! Type 1
 
     Dim UltimaNotaMusical As Integer
-    ' !!! Attention: Magic Number Code.
-    ' !!! Type 8
 
     'Defining a compass
     Dim Compasso As Integer
-    ' !!! Attention: Magic Number Code.
-    ' !!! Type 27
 
     ' DO we have a Ligação between two or more notes?! We need this flat for that!
-    ' !!! Attention: Magic Number Code.
-    ' !!! Type 9
     Dim OpçãoLigação As Boolean 'It indicates if there is or there is not a Ligação between notes on the music sheet.
     Dim Ligação As Rectangle 'It will contain the values to draw the rectangle on the bitmap.
 
     'We will define the necessary spacing in the music sheet form to not overlap the acidentes (#, & b)
-    ' !!! Attention: Magic Number Code.
-    ' !!! Type 31
     Dim EspaçoAcidentes As Integer
-    Dim AcidentePermanente As String 'This variable will contain the Octave that gives uS information about the position of an acidente when it becomes a sustenido TYPE 32
+    Dim AcidentePermanente As String 'This variable will contain the Octave that gives uS information about the position of an acidente when it becomes a sustenido
     Dim AcidenteIsolado As String
     Dim Silencio As Integer
 

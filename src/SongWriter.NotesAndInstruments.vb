@@ -181,7 +181,7 @@ err:
         Dim MemPautaPosXnaMem As Integer
         ' Slot index from X: X 140 gives (140 - 40) / 20 = 5. CInt rounds halves to even, so X 50
         ' gives 0 and X 70 gives 2.
-        MemPautaPosXnaMem = CInt((CoordenadaXSup - 40) / 20)                     'Linha de Cod adicionada
+        MemPautaPosXnaMem = CInt((CoordenadaXSup - 40) / 20)
         Dim EsppXQunotas As Integer = EspassamentoEntreNotas * MemMáxima        '200
         ' If EspassamentoEntreNotas or MemMáxima is 0, the division gives infinity or NaN and the
         ' Integer conversion throws here, before the Try.
@@ -270,7 +270,7 @@ err:
 
         Dim MemPautaPosXnaMem As Integer
         ' Same slot arithmetic as above: X 140 gives slot 5.
-        MemPautaPosXnaMem = CInt((CoordenadaXInf - 40) / 20)                        'Linha de Cod adicionada
+        MemPautaPosXnaMem = CInt((CoordenadaXInf - 40) / 20)
         Dim EsppXQunotas As Integer = EspassamentoEntreNotas * MemMáxima           '200
         Dim qtPosPautaAtual As Integer = Math.Floor(CoordenadaXInf / EsppXQunotas) 'Obtem a atual pauta e divide Memáxima(200) para obter qt(album) actual x200  
         Dim SubParaObterSupPosPauta As Integer = CoordenadaXInf - (EsppXQunotas * qtPosPautaAtual) 'Exemplo: Se CoordenadaNotas for 440 "CoordenadaXInf-(200*2)=40   
